@@ -9,8 +9,6 @@ Partial Public Class frmMain
 
 #End Region
 
-    Private Delegate Sub MonByCodeDele(ByVal code As String, ByVal product As frmMain.ProductType)
-
     ''' <summary>
     ''' Values are numbered explicitly, so reordering the members does not change what each one
     ''' converts to.
@@ -21,8 +19,6 @@ Partial Public Class frmMain
         FFUTURES = 2
         STOCKOPTIONS = 3
     End Enum
-
-    Private Delegate Sub RecoverByFeederDelegate(ByVal feeder As String)
 
     ''' <summary>
     ''' Eight 16-bit fields in this order, 16 bytes under the default sequential layout of a VB
@@ -39,10 +35,6 @@ Partial Public Class frmMain
         Public wSecond As Short
         Public wMilliseconds As Short
     End Structure
-
-    Private Delegate Sub UnmonByCodeDele(ByVal code As String, ByVal product As frmMain.ProductType)
-
-    Private Delegate Sub monitorListDelegate()
 
     ''' <summary>
     ''' Raised once per owner-drawn panel paint. The Index cases must follow the order of panels in

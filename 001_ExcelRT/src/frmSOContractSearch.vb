@@ -376,12 +376,12 @@ Public Class frmSOContractSearch
                     Else
                         If callPut = "A" Then
                             If getOptionsContractMonthNumber(contractCode.Substring(contractCode.Length - 2, 1)) = month _
-                            And getYearFromCode(Right(contractCode, 1)) = year Then
+                            And getYearFromCode(Strings.Right(contractCode, 1)) = year Then
                                 outputHash(contractCode) = generateFullContractDetailsFromContractCode(contractCode)
                             End If
                         Else
                             If getOptionsContractMonthNumber(contractCode.Substring(contractCode.Length - 2, 1)) = month _
-                            And getYearFromCode(Right(contractCode, 1)) = year _
+                            And getYearFromCode(Strings.Right(contractCode, 1)) = year _
                             And getOptionsContractCallPut(contractCode.Substring(contractCode.Length - 2, 1)) = callPut Then
                                 outputHash(contractCode) = generateFullContractDetailsFromContractCode(contractCode)
                             End If
@@ -421,13 +421,13 @@ Public Class frmSOContractSearch
             For i As Integer = 0 To SOStockNameList.Count - 1
                 ' Only the first three characters of the contract are compared with codeInHKATS.
                 ' If several stocks match, the last one wins.
-                If Left(contract, 3).Equals(SOStockNameList(i + 1).codeInHKATS) Then
-                    yearStr = getYearFromCode(Right(contract, 1))
+                If Strings.Left(contract, 3).Equals(SOStockNameList(i + 1).codeInHKATS) Then
+                    yearStr = getYearFromCode(Strings.Right(contract, 1))
 
                     tMonth = getOptionsContractMonthNumber(Mid(contract, Len(contract) - 1, 1))
                     monthStr = resFile.GetString(Format(tMonth, "0#"))
 
-                    monthCode = Left(Right(contract, 2), 1)
+                    monthCode = Strings.Left(Strings.Right(contract, 2), 1)
                     callPutCode = getOptionsContractCallPut(monthCode)
 
                     If callPutCode = "C" Then
@@ -450,12 +450,12 @@ Public Class frmSOContractSearch
             Next
 
             If bFoundName = False Then
-                yearStr = getYearFromCode(Right(contract, 1))
+                yearStr = getYearFromCode(Strings.Right(contract, 1))
 
                 tMonth = getOptionsContractMonthNumber(Mid(contract, Len(contract) - 1, 1))
                 monthStr = resFile.GetString(Format(tMonth, "0#"))
 
-                monthCode = Left(Right(contract, 2), 1)
+                monthCode = Strings.Left(Strings.Right(contract, 2), 1)
                 callPutCode = getOptionsContractCallPut(monthCode)
 
                 If callPutCode = "C" Then

@@ -24,7 +24,6 @@ Partial Module modDDECmdProceed
     ''' its value.
     ''' </summary>
     Public Delegate Sub _ProcessCommand(ByVal hWnd As IntPtr, ByVal item As String, ByVal value As String)
-    Private Delegate Sub _ProcessResposne(ByVal hWnd As IntPtr, ByVal item As String, ByVal msg As String)
 
 
     ''' <summary>
