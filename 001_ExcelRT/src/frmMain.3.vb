@@ -258,10 +258,13 @@ Partial Public Class frmMain
                 Catch exin As Exception
                     writeError("updateCallback:in - " & exin.Message, False)
                 Finally
-                    muxUpdateSTKBuffer.ReleaseMutex()
-                    muxUpdateFUTBuffer.ReleaseMutex()
-                    muxUpdateFFBuffer.ReleaseMutex()
-                    muxUpdateOPTBuffer.ReleaseMutex()
+                    ' Only the mutex of this feeder's market was taken.
+                    Select Case feeder
+                        Case STKADV, STKADVCC : muxUpdateSTKBuffer.ReleaseMutex()
+                        Case FUTADV, FUTADVGAME : muxUpdateFUTBuffer.ReleaseMutex()
+                        Case FFADV : muxUpdateFFBuffer.ReleaseMutex()
+                        Case OPTADV : muxUpdateOPTBuffer.ReleaseMutex()
+                    End Select
                 End Try
             End If
 

@@ -351,6 +351,7 @@ Partial Public Class frmMain
 
                 ''get all positions data from DC
                 cDCr2dde.request("Positions", False)
+                cDCr2dde.request("Balance", False)
 
                 ''get all input callback data by request
                 cDCr2dde.request("STK_IN", False)

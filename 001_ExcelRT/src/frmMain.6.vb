@@ -31,7 +31,31 @@ Partial Public Class frmMain
     End Sub
 
 
+    ' Every 100 ms: the order updates that updateCallback buffered while their market was blocked (during
+    ' a recovery) are processed in their order of arrival, as updateCallback processes them, once that
+    ' market is no longer blocked.
     Private Sub tmrRefresh_Elapsed(ByVal sender As System.Object, ByVal e As System.Timers.ElapsedEventArgs) Handles tmrRefresh.Elapsed
+        resumeUpdateBuffer(muxUpdateSTKBuffer, updateSTKBuffer, updateSTKBlocked, AddressOf processSTKUpdate)
+        resumeUpdateBuffer(muxUpdateFUTBuffer, updateFUTBuffer, updateFUTBlocked, AddressOf processFUTUpdate)
+        resumeUpdateBuffer(muxUpdateFFBuffer, updateFFBuffer, updateFFBlocked, AddressOf processFFUpdate)
+        resumeUpdateBuffer(muxUpdateOPTBuffer, updateOPTBuffer, updateOPTBlocked, AddressOf processOPTUpdate)
+    End Sub
+
+    Private Sub resumeUpdateBuffer(ByVal mux As Mutex, ByVal buffer As Specialized.StringCollection, ByRef blocked As Boolean, ByVal process As Action(Of String))
+        If buffer.Count = 0 Then Exit Sub
+        mux.WaitOne()
+        Try
+            If Not blocked Then
+                For Each value As String In buffer
+                    process(value)
+                Next
+                buffer.Clear()
+            End If
+        Catch ex As Exception
+            writeError("tmrRefresh_Elapsed - " & ex.Message, False)
+        Finally
+            mux.ReleaseMutex()
+        End Try
     End Sub
 
     Private Sub btnSATSConnected_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnSATSConnected.MouseMove

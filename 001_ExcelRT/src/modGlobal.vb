@@ -270,6 +270,28 @@ Module modGlobal
 
     Private reconWebService As Boolean = False
 
+    ' Every minute after login: asks the web service for a heartbeat; when it fails, the web service
+    ' is shown disconnected and connected again through iniWebService.
+    Private Sub tmrHeartbeat_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles tmrHeartbeat.Elapsed
+        If reconWebService Then Exit Sub
+        reconWebService = True
+        Try
+            DDESws.GetHeartBeat()
+        Catch ex As Exception
+            writeError("tmrHeartbeat_Elapsed() " + ex.Message, False)
+            If isWSConnected AndAlso Not IsNothing(fMain) Then
+                isWSConnected = False
+                fMain.sbMain.Refresh()
+                If Not cDCr2dde Is Nothing Then
+                    Call cDCr2dde.StatusCallBack(Nothing, "System", "W_Status", "disconnected")
+                End If
+            End If
+            iniWebService()
+        Finally
+            reconWebService = False
+        End Try
+    End Sub
+
     Public Sub exitApplication()
         setConfig()
 
