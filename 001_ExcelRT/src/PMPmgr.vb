@@ -31,6 +31,21 @@ Partial Public Class PMPmgr
     Protected uID As String  '//id generate by APP
 
     ''' <summary>
+    ''' Creates the client and joins its message, close and open events to the handlers below. uID
+    ''' is unique per manager (clsDataCenter maps it to the feeder); rcwHandle keeps the client
+    ''' alive until Dispose. The feed takes no login: username begins the uID and password is not used.
+    ''' </summary>
+    Public Sub New(ByVal username As String, ByVal password As String)
+        pmpClient = New PMPClientAPILib.client
+        rcwHandle = GCHandle.Alloc(pmpClient)
+        AddHandler pmpClient.OnMessageReceived, AddressOf OnMessageReceived
+        AddHandler pmpClient.OnCloseRecieved, AddressOf OnCloseRecieved
+        AddHandler pmpClient.OnOpenRecieved, AddressOf OnOpenRecieved
+        uID = username & "_" & Guid.NewGuid().ToString("N")
+        _connID = "0"
+    End Sub
+
+    ''' <summary>
     ''' Terminate runs only while rcwHandle is allocated, and freeing it afterwards makes a second
     ''' Dispose do nothing.
     ''' </summary>

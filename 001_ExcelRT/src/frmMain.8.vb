@@ -37,6 +37,29 @@ Partial Public Class frmMain
     End Structure
 
     ''' <summary>
+    ''' Sets the system clock to value, taken as UTC. A refusal by the system (a zero result, or no
+    ''' kernel32 at all) is logged as synSystemTime logs its own failures.
+    ''' </summary>
+    Private Sub SetWindowsClock(ByVal value As DateTime)
+        Dim st As SYSTEMTIME
+        st.wYear = CShort(value.Year)
+        st.wMonth = CShort(value.Month)
+        st.wDayOfWeek = CShort(value.DayOfWeek)
+        st.wDay = CShort(value.Day)
+        st.wHour = CShort(value.Hour)
+        st.wMinute = CShort(value.Minute)
+        st.wSecond = CShort(value.Second)
+        st.wMilliseconds = CShort(value.Millisecond)
+        Try
+            If SetSystemTime(st) = 0 Then
+                writeError("frmMain - SetWindowsClock: the system refused the time " & value.ToString("yyyy-MM-dd HH:mm:ss"), False)
+            End If
+        Catch ex As Exception
+            writeError("frmMain - SetWindowsClock: " & ex.Message, False)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Raised once per owner-drawn panel paint. The Index cases must follow the order of panels in
     ''' sbMain. An index outside 0 to 9 paints nothing, but the tooltips below are still refreshed.
     ''' </summary>

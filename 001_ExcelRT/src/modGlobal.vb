@@ -12,7 +12,7 @@ Imports System.Security.Cryptography.X509Certificates
 
 Module modGlobal
     Public DDESws As DDESWebServ.DDERM
-    Public Const DDEStestingWS As String = "https://dde.broker.example/DDEws/DDERM.asmx"
+    Public ReadOnly DDEStestingWS As String = If(Environ("EXCELRT_GUIDANCE") <> "", "", "https://dde.broker.example/DDEws/DDERM.asmx")
 
     Public isTesting As Boolean = False
 
@@ -99,7 +99,7 @@ Module modGlobal
     Public StOptFeedIP As String = ""
     Public OPTADVIP As String = ""
 
-    Public guidanceAddressArray() As String = {"http://guide.broker.example/ats/ddeip.asp"}
+    Public guidanceAddressArray() As String = If(Environ("EXCELRT_GUIDANCE") <> "", {Environ("EXCELRT_GUIDANCE")}, {"http://guide.broker.example/ats/ddeip.asp"})
 
     Public guidanceAddressDelayPenaltyArray() As Integer = {0, 3000}
 
@@ -519,18 +519,19 @@ Module modGlobal
 
     <STAThread()>
     Public Sub Main()
+        StartProgram(System.Environment.GetCommandLineArgs())
+    End Sub
+
+    ' Main's work for a command line (its first element the program itself).
+    Public Sub StartProgram(ByVal commandLine() As String)
 
         Try
 
-
-            Dim commandLine() As String
             Dim x As Boolean = False
 
             setUICulture("en")
 
             LocRM = New ResourceManager("ExcelRT.resLanguage", Assembly.GetExecutingAssembly)
-
-            commandLine = System.Environment.GetCommandLineArgs()
 
             If commandLine.Length < 4 Then
 
