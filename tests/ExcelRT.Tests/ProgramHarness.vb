@@ -85,6 +85,19 @@ Public Module ProgramHarness
         Return CType(ui.Invoke(f), T)
     End Function
 
+    ' Starts an action on the program's UI thread without waiting (for one that opens a modal dialog).
+    Public Sub PostUI(ByVal action As Action)
+        ui.BeginInvoke(action)
+    End Sub
+
+    ' The value the program keeps for a DDE item of a topic (what a linked spreadsheet gets), or
+    ' Nothing where the topic is not registered.
+    Public Function DdeValue(ByVal topic As String, ByVal item As String) As String
+        Dim topics As Hashtable = CType(GetType(clsDC2DDE).GetField("DDEform", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(cDCr2dde), Hashtable)
+        Dim server As VBDDE.DDERM = CType(topics(topic), VBDDE.DDERM)
+        Return If(server Is Nothing, Nothing, server.Item(item))
+    End Function
+
     ' Clicks the named control of a form, on the UI thread.
     Public Sub Click(ByVal form As Control, ByVal name As String)
         OnUI(Sub() CType(form.Controls.Find(name, True)(0), Button).PerformClick())

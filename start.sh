@@ -1,0 +1,26 @@
+#!/usr/bin/env bash
+# Starts one of the programs here under Mono, against the broker stand-in on this machine:
+#   ./start.sh server                      the broker stand-in alone (web 8780, feed 8781)
+#   ./start.sh main -O SATS USER01         Excel RealTime
+#   ./start.sh launcher -O SATS USER01     the launcher (update check, then Excel RealTime)
+#   ./start.sh close                       the launcher's list of running copies to close
+#   ./start.sh uninstall                   the uninstaller (Windows Installer's stand-in on PATH)
+# Run ./test.sh once first (it installs Mono and Xvfb and builds). Without DISPLAY, windows open in Xvfb.
+set -euo pipefail
+cd "$(dirname "$0")"
+WEB_PORT=${WEB_PORT:-8780}; FEED_PORT=${FEED_PORT:-8781}
+export MONO_IOMAP=all
+export EXCELRT_GUIDANCE="http://127.0.0.1:$WEB_PORT/ats/ddeip.asp"   # the guidance page: the stand-in
+mkdir -p "$HOME/.mono/registry/CurrentUser/console"                   # Windows always has HKCU\Console
+server=stubs/BrokerServer/bin/Debug/net48/BrokerServer.exe
+serve() { curl -s -o /dev/null "$EXCELRT_GUIDANCE" || { mono "$server" "$WEB_PORT" "$FEED_PORT" & sleep 2; }; }
+gui() { if [ -n "${DISPLAY:-}" ]; then mono "$@"; else xvfb-run -a -s "-screen 0 1280x1024x24" mono "$@"; fi; }
+what=${1:-}; shift || true
+case "$what" in
+  server) exec mono "$server" "$WEB_PORT" "$FEED_PORT" ;;
+  main) serve; gui "bin/Excel RealTime.exe" "$@" ;;
+  launcher) serve; gui bin/ExcelRT_Launcher.exe "$@" ;;
+  close) gui bin/ExcelRT_Launcher.exe -close ;;
+  uninstall) PATH="$PWD/stubs/msiexec:$PATH" mono bin/Uninstall.exe ;;
+  *) sed -n '2,8p' "$0"; exit 2 ;;
+esac
