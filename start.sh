@@ -5,7 +5,7 @@
 #   ./start.sh launcher -O SATS USER01     the launcher (update check, then Excel RealTime)
 #   ./start.sh close                       the launcher's list of running copies to close
 #   ./start.sh uninstall                   the uninstaller (Windows Installer's stand-in on PATH)
-# Run ./test.sh once first (it installs Mono and Xvfb and builds). Without DISPLAY, windows open in Xvfb.
+# Run ./test.sh once first (it installs Mono, Xvfb and openbox, and builds).
 set -euo pipefail
 cd "$(dirname "$0")"
 WEB_PORT=${WEB_PORT:-8780}; FEED_PORT=${FEED_PORT:-8781}
@@ -14,13 +14,22 @@ export EXCELRT_GUIDANCE="http://127.0.0.1:$WEB_PORT/ats/ddeip.asp"   # the guida
 mkdir -p "$HOME/.mono/registry/CurrentUser/console"                   # Windows always has HKCU\Console
 server=stubs/BrokerServer/bin/Debug/net48/BrokerServer.exe
 serve() { curl -s -o /dev/null "$EXCELRT_GUIDANCE" || { mono "$server" "$WEB_PORT" "$FEED_PORT" & sleep 2; }; }
-gui() { if [ -n "${DISPLAY:-}" ]; then mono "$@"; else xvfb-run -a -s "-screen 0 1280x1024x24" mono "$@"; fi; }
+# Without a display, the windows open on Xvfb display :42 (kept for later starts; screenshots:
+# DISPLAY=:42 import -window root shot.png), with a window manager, which activates the forms (the
+# launcher starts its job on activation).
+if [ -z "${DISPLAY:-}" ]; then
+  export DISPLAY=:42
+  if [ ! -e /tmp/.X11-unix/X42 ]; then
+    Xvfb :42 -screen 0 1280x1024x24 >/dev/null 2>&1 & sleep 1
+    openbox >/dev/null 2>&1 &
+  fi
+fi
 what=${1:-}; shift || true
 case "$what" in
   server) exec mono "$server" "$WEB_PORT" "$FEED_PORT" ;;
-  main) serve; gui "bin/Excel RealTime.exe" "$@" ;;
-  launcher) serve; gui bin/ExcelRT_Launcher.exe "$@" ;;
-  close) gui bin/ExcelRT_Launcher.exe -close ;;
+  main) serve; mono "bin/Excel RealTime.exe" "$@" ;;
+  launcher) serve; mono bin/ExcelRT_Launcher.exe "$@" ;;
+  close) mono bin/ExcelRT_Launcher.exe -close ;;
   uninstall) PATH="$PWD/stubs/msiexec:$PATH" mono bin/Uninstall.exe ;;
   *) sed -n '2,8p' "$0"; exit 2 ;;
 esac
