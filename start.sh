@@ -10,6 +10,9 @@ set -euo pipefail
 cd "$(dirname "$0")"
 WEB_PORT=${WEB_PORT:-8780}; FEED_PORT=${FEED_PORT:-8781}
 export MONO_IOMAP=all
+# The launcher starts "<folder>\Excel RealTime.exe": Mono takes the part before the backslash for the
+# program's folder, so its libraries are also looked for in bin/.
+export MONO_PATH="$PWD/bin"
 export EXCELRT_GUIDANCE="http://127.0.0.1:$WEB_PORT/ats/ddeip.asp"   # the guidance page: the stand-in
 mkdir -p "$HOME/.mono/registry/CurrentUser/console"                   # Windows always has HKCU\Console
 server=stubs/BrokerServer/bin/Debug/net48/BrokerServer.exe
