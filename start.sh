@@ -5,7 +5,7 @@
 #   ./start.sh launcher -O SATS USER01     the launcher (update check, then Excel RealTime)
 #   ./start.sh close                       the launcher's list of running copies to close
 #   ./start.sh uninstall                   the uninstaller (Windows Installer's stand-in on PATH)
-# Run ./test.sh once first (it installs Mono, Xvfb and openbox, and builds).
+# Run ./test.sh once first (it installs Mono, Xvfb, openbox and xcompmgr, and builds).
 set -euo pipefail
 cd "$(dirname "$0")"
 WEB_PORT=${WEB_PORT:-8780}; FEED_PORT=${FEED_PORT:-8781}
@@ -25,6 +25,7 @@ if [ -z "${DISPLAY:-}" ]; then
   if [ ! -e /tmp/.X11-unix/X42 ]; then
     Xvfb :42 -screen 0 1280x1024x24 >/dev/null 2>&1 & sleep 1
     openbox >/dev/null 2>&1 &
+    xcompmgr >/dev/null 2>&1 &   # window opacity (the login form is invisible at opacity 0)
   fi
 fi
 what=${1:-}; shift || true

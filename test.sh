@@ -1,10 +1,10 @@
 #!/usr/bin/env bash
-# Installs what is missing (Mono, Xvfb, a window manager for the start commands), builds every part, the stand-ins and the tests, and runs the tests.
+# Installs what is missing (Mono, Xvfb, a window manager and compositor for the start commands), builds every part, the stand-ins and the tests, and runs the tests.
 set -euo pipefail
 cd "$(dirname "$0")"
-if ! command -v mono >/dev/null || ! command -v xvfb-run >/dev/null || ! command -v openbox >/dev/null; then
+if ! command -v mono >/dev/null || ! command -v xvfb-run >/dev/null || ! command -v openbox >/dev/null || ! command -v xcompmgr >/dev/null; then
   apt-get update -qq
-  DEBIAN_FRONTEND=noninteractive apt-get install -y -qq mono-complete xvfb openbox >/dev/null
+  DEBIAN_FRONTEND=noninteractive apt-get install -y -qq mono-complete xvfb openbox xcompmgr >/dev/null
 fi
 dotnet build ExcelRT.slnx -nologo -v:q
 # The xunit console runner sits beside the programs, so Application.StartupPath is their folder.
