@@ -13,12 +13,22 @@ mkdir -p "$HOME/.mono/registry/CurrentUser/console"   # Windows always has HKCU\
 export MONO_IOMAP=all
 cd bin
 set +e
-xvfb-run -a -s "-screen 0 1280x1024x24" mono xunit.console.exe ExcelRT.Tests.dll -noshadow -parallel none -xml ../tests/results.xml 2>&1 | tee ../tests/test-output.txt
-rc=${PIPESTATUS[0]}
-set -e
-line=$(grep -E "Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+" ../tests/test-output.txt | tail -1 || true)
-if [ -z "$line" ]; then echo "the test runner ended without a summary"; exit 1; fi
-total=$(sed -E 's/.*Total: ([0-9]+).*/\1/' <<<"$line"); errors=$(sed -E 's/.*Errors: ([0-9]+).*/\1/' <<<"$line")
-failed=$(sed -E 's/.*Failed: ([0-9]+).*/\1/' <<<"$line"); skipped=$(sed -E 's/.*Skipped: ([0-9]+).*/\1/' <<<"$line")
-echo "$((total - failed - skipped)) passed, $((failed + errors)) failed, $skipped skipped"
+# Each test class runs in a runner of its own: a fresh program state, broker stand-in and X display.
+classes=$(grep -l -E "<(Fact|Theory)" ../tests/ExcelRT.Tests/*.vb | xargs grep -h -o -E "^Public Class [A-Za-z0-9_]+" | awk '{print $3}')
+passed=0; failed=0; skipped=0; rc=0
+: > ../tests/test-output.txt
+for c in $classes; do
+  timeout 900 xvfb-run -a -s "-screen 0 1280x1024x24" mono xunit.console.exe ExcelRT.Tests.dll -noshadow -parallel none \
+    -class "ExcelRT.Tests.$c" > ../tests/test-output-class.txt 2>&1
+  code=$?
+  cat ../tests/test-output-class.txt >> ../tests/test-output.txt
+  grep -E "\[FAIL\]|^\s+(Assert|System)\.|Total:" ../tests/test-output-class.txt | head -40
+  line=$(grep -E "Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+" ../tests/test-output-class.txt | tail -1)
+  if [ -z "$line" ]; then echo "$c: the test runner ended without a summary"; failed=$((failed + 1)); rc=1; continue; fi
+  total=$(sed -E 's/.*Total: ([0-9]+).*/\1/' <<<"$line"); errors=$(sed -E 's/.*Errors: ([0-9]+).*/\1/' <<<"$line")
+  f=$(sed -E 's/.*Failed: ([0-9]+).*/\1/' <<<"$line"); sk=$(sed -E 's/.*Skipped: ([0-9]+).*/\1/' <<<"$line")
+  passed=$((passed + total - f - sk)); failed=$((failed + f + errors)); skipped=$((skipped + sk))
+  [ $code -ne 0 ] && rc=1
+done
+echo "$passed passed, $failed failed, $skipped skipped"
 exit $rc

@@ -235,6 +235,8 @@ Public Class clsDataCenter
 
         On Error Resume Next
 
+        ' Index keys were requested on MAINIndex whatever feeder the caller passed.
+        If key = "HSI_INDEX" Or key = "HHI_INDEX" OrElse key = "VHS_INDEX" Then feeder = MAINIndex
         Dim feeder_WAN = feeder
         If TypeOf iReq Is ctlStockOptions Then
             feeder = StockOptionAlias

@@ -527,7 +527,7 @@ Public Class ctlStockOptions
             ' cached record when a contract is subscribed, in monitorAllList and addItem.
             If fid.ToString = "P3" Then Exit Sub
             If (IsNothing(Me.Handle)) Then Exit Sub
-            If value.Equals(String.Empty) Then Exit Sub
+            If value.Equals(String.Empty) AndAlso key <> "STATUS" Then Exit Sub
 
             ' STATUS messages get through although STATUS is not a listed contract. Updates for
             ' contracts no longer in the list are ignored.

@@ -112,6 +112,10 @@ Partial Public Class frmMain
                 End If
                 fMain.sbMain.Refresh()
 
+            ElseIf key = "STATUS" AndAlso feeder = STKADVCC Then
+                ' The China Connect feed's link, which its recovery (startWDSRecover) reads.
+                isSTKCCPMPSconnected = (fid = "1")
+
             ElseIf key = "STATUS" _
             AndAlso (feeder = FUTADV _
             Or feeder = FUTADVGAME) Then
@@ -295,6 +299,9 @@ Partial Public Class frmMain
             Dim ordPrice As String
 
             Dim sb As New StringBuilder
+            ' This handler's own separator ("~:~" for the record, "|" for the message): the shared
+            ' DELIMITER stays "~:~" for the replies that other threads build meanwhile.
+            Dim DELIMITER As String = "~:~"
 
             writeError("1) inside - processSTKUpdate", False)
 

@@ -36,6 +36,7 @@ Partial Public Class frmMain
         Dim sessionFlag As Integer
         Dim strbuilSend As New StringBuilder
         Dim ordType As Integer
+        Dim DELIMITER As String = "|" ' This handler's own separator: the shared DELIMITER stays "~:~" for the replies that other threads build meanwhile.
 
         ' The line must hold at least 19 "|"-separated fields (0 to 18), or the reads below throw.
         ' Fields 4 to 7, 11, 12 and 18 go through CInt or CDbl and throw on non-numeric text.
@@ -209,6 +210,7 @@ Partial Public Class frmMain
         Dim ordNo As String
         Dim str1 As String
         Dim str2 As String
+        Dim DELIMITER As String = "|" ' This handler's own separator: the shared DELIMITER stays "~:~" for the replies that other threads build meanwhile.
 
         ' The line must hold at least 22 "|"-separated fields (0 to 21), or the reads below throw.
         Dim strList() As String = Split(value, "|")

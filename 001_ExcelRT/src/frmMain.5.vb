@@ -26,6 +26,7 @@ Partial Public Class frmMain
         Dim ls_ExePrice As String
         Dim ls_OpCl As String
         Dim ls_CtCode As String
+        Dim DELIMITER As String = "|" ' This handler's own separator: the shared DELIMITER stays "~:~" for the replies that other threads build meanwhile.
 
         lsa_newData = Split(value, "|")
         newOpt = New clsOptOrders(value)
@@ -170,9 +171,6 @@ Partial Public Class frmMain
                 ls_temp.Append("InBy=" & loo_clsTrade.InputBy & DELIMITER)
                 ls_temp.Append("WDBy=" & loo_clsTrade.WithdrawBy)
 
-                ' DELIMITER is shared with other members of this form, for example the layout key
-                ' on closing and the key-list splits on load. It was switched to "|" only to build
-                ' this message and is set back to "~:~" here.
                 DELIMITER = "~:~"
                 writeCallBackLog(ls_temp.ToString(), False, "OptCBMsg.txt")
                 ' The log above keeps the full message. Only the copy sent to the spreadsheet is
@@ -290,6 +288,7 @@ Partial Public Class frmMain
         Try
 
             ''set the language
+            setUICulture(langCode)
             If langCode = "en" Then
                 mnuLangENG.Checked = True
             ElseIf langCode = "zh-CHT" Then

@@ -129,7 +129,9 @@ Partial Public Class frmMain
                 End If
             End If
 
-            ' The lists are cleared before refreshAllList so the grids redraw empty.
+            ' The codes are released before the lists are cleared, and the lists are cleared before
+            ' refreshAllList so the grids redraw empty.
+            unMonitorAllList()
             defineListStock.Clear()
             defineListStockOptions.Clear()
             defineListLocatorriTo.Clear()
@@ -137,7 +139,6 @@ Partial Public Class frmMain
 
 
             refreshAllList()
-            unMonitorAllList()
             ' An empty new list counts as saved, so a second newList does not ask again.
             isSaved = True
         Catch ex As Exception
@@ -552,6 +553,7 @@ Partial Public Class frmMain
 
                     objWriter.Flush()
                     objWriter.Close()
+                    isSaved = True
                 End If
             End If
         Catch ex As Exception

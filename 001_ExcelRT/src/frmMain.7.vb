@@ -83,6 +83,7 @@ Partial Public Class frmMain
 
                 astreamWriter.Flush()
                 astreamWriter.Close()
+                isSaved = True
             End If
         Catch ex As Exception
             Msgbox(Nothing, "Save file Error.", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)

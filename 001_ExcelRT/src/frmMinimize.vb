@@ -29,10 +29,11 @@ Public Class frmMinimize
 
     ''' <summary>
     ''' Closing this window closes the main window instead; the cancel keeps this form from closing
-    ''' so it stays available.
+    ''' so it stays available. Once the main window is gone (the program is ending), it closes as any
+    ''' window does.
     ''' </summary>
     Private Sub frmMinimize_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-
+        If fMain.IsDisposed Then Exit Sub
         fMain.Show()
         fMin.Hide()
         fMain.Close()

@@ -217,7 +217,7 @@ Module modDDECmdProceed
             End If
             cDCr2dde.StatusCallBack("Report", "FFBal", "UpdateTime", DateTime.Now.ToString("HH:mm:ss"))
             resp = GetSha1Hash(resp)
-            cDCr2dde.StatusCallBack("Report", "Positions", "FF", "FINISH" & DELIMITER & resp & DELIMITER & DateTime.Now.ToString("HHmmssfff")) 'Unable to use as item for cDCr2dde.StatusCallBack because item cannot be more than 10 char
+            cDCr2dde.StatusCallBack("Report", "Balance", "FF", "FINISH" & DELIMITER & resp & DELIMITER & DateTime.Now.ToString("HHmmssfff")) 'Unable to use as item for cDCr2dde.StatusCallBack because item cannot be more than 10 char
             Response(hWnd, item, CStr(cmdID) & DELIMITER & "COMMAND_SUCCESS")
         Else
             Response(hWnd, item, CStr(cmdID) & DELIMITER & "COMMAND_FAIL" & DELIMITER & "INVALID_PARAM" & DELIMITER & value)

@@ -396,10 +396,9 @@ Partial Module modDDECmdProceed
             lastOrderNo = orderNo
         Loop While splitCount < SATSmaxOrderSplit AndAlso remainQty > 0
 
-        ' This check does not depend on the L permission. When inQty is above one maximum slice,
-        ' the caller gets this text instead of an order number and reports COMMAND_FAIL with
-        ' SUBMIT_LARGE_ORDER, even though the slices above were already submitted.
-        If inQty > SATSmaxOrderLot * lotSize Then
+        ' Quantity left after SATSmaxOrderSplit slices was not submitted: the caller reports
+        ' COMMAND_FAIL with SUBMIT_LARGE_ORDER (the slices above stay submitted).
+        If remainQty > 0 Then
             Return "SUBMIT_LARGE_ORDER"
         End If
         Return lastOrderNo

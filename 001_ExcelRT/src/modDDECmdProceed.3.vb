@@ -64,6 +64,8 @@ Partial Module modDDECmdProceed
             Else
                 Response(hWnd, item, cmdID & DELIMITER & "COMMAND_FAIL" & DELIMITER & openCloseStr & DELIMITER & value)
             End If
+        Else
+            Response(hWnd, item, cmdID & DELIMITER & "COMMAND_FAIL" & DELIMITER & "INVALID_PARAM" & DELIMITER & value)
         End If
     End Sub
 

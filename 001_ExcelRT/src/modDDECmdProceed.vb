@@ -16,7 +16,7 @@ Partial Module modDDECmdProceed
     Public Sub ProcessCommand(ByVal hWnd As IntPtr, ByVal item As String, ByVal value As String)
         If item.ToUpper <> "COMMAND" Then Return
         Try
-            Dim busy = Thread.VolatileRead(blockUpdate)
+            Dim busy = Volatile.Read(blockUpdate)
             If busy Then
                 Try
                     muxProcessBuffer.WaitOne()
@@ -44,7 +44,7 @@ Partial Module modDDECmdProceed
                 Exit Sub
             End If
             Dim tempTime As Object = Date.Now
-            If tempTime > Thread.VolatileRead(sessionExpTime) Then
+            If tempTime > sessionExpTime Then
                 Response(hWnd, item, "-1" & DELIMITER & "COMMAND_FAIL" & DELIMITER & "SESSION_EXPIRED" & DELIMITER & value)
                 Exit Sub
             End If

@@ -301,7 +301,7 @@ Module modGlobal
     End Sub
 
     Public Function ExtendSession() As String
-        If Now < Thread.VolatileRead(sessionExpTime) Then
+        If Now < sessionExpTime Then
             Thread.VolatileWrite(sessionExpTime, Now.AddHours(sessionLifeTime))
             Return "T"
         Else

@@ -71,7 +71,7 @@ Public Class Broker
                 Case "GetDDEAccount2" : Return DDEAccount(p("userid"), p("channel"))
                 Case "CheckLoginNoPwd" : Return CheckLogin(p("userid"))
                 Case "LogOut" : loggedIn.Remove(p("userid")) : Return ""
-                Case "UpdateVersion" : Return ""
+                Case "UpdateVersion" : Console.WriteLine("UpdateVersion " & p("userid") & " " & p("version")) : Return ""
                 Case "ChangePwd" : Return ChangePassword(p("userid"), p("Opwd"), p("Npwd"))
                 Case "GetMessage" : Return String.Join(D, data.Setting("message").Split("|"c))
                 Case "GetAgreement" : Return String.Join(D, data.Setting("agreement").Split("|"c))
@@ -121,7 +121,7 @@ Public Class Broker
                 Case "FFATS_FFRequestList" : Return KeyList("FF", p("UserID"), D)
                 Case "OATS_RequestList" : Return KeyList("OATS", p("userid"), ",")
                 ' ---- time and history
-                Case "FATS_SynTime" : Return DateTime.UtcNow.ToString("M/d/yyyy h:mm:ss tt", inv)
+                Case "FATS_SynTime" : Return DateTime.UtcNow.AddSeconds(BrokerData.Num(data.Setting("clockoffset"))).ToString("M/d/yyyy h:mm:ss tt", inv)
                 Case "GetLFHistMkHours" : Return String.Join(D2, data.Setting("hours").Split(","c).Select(Function(h) String.Join(D, h.Split("-"c).Select(Function(t) TimeSpan.Parse(t.Trim(), inv).ToString()))))
                 Case "FATS_GetMinHisData" : Return MinuteBars(p("ContCode"), XmlConvert.ToDateTime(p("StartTime"), XmlDateTimeSerializationMode.Local), XmlConvert.ToDateTime(p("EndTime"), XmlDateTimeSerializationMode.Local), CLng(BrokerData.Num(p("StartSeq"))))
                 Case "GetHistoryByDate" : Return DayBars(p("contract"), CInt(BrokerData.Num(p("numOfDay"))))
@@ -275,7 +275,7 @@ Public Class Broker
 
     Private Function CheckLogin(ByVal id As String) As String
         Dim row As String() = UserRow(id)
-        If row Is Nothing Then Return "F"
+        If row Is Nothing OrElse row(5) = "" Then Return "F" ' no password on file to log in with
         If row(4) = "S" Then Return "S"
         If loggedIn.Contains(row(1)) Then Return "X"
         loggedIn.Add(row(1))
@@ -382,11 +382,12 @@ Public Class Broker
     Private Sub Match(ByVal o As Order)
         Dim last As Double = LastPrice(o.Product, o.Code)
         If o.Outstanding > 0 AndAlso last > 0 AndAlso (o.Price = 0 OrElse (o.Buy AndAlso o.Price >= last) OrElse (Not o.Buy AndAlso o.Price <= last)) Then
+            Dim qty As Long = o.Outstanding
             o.DonePrice = last
-            o.Done += o.Outstanding
+            o.Done += qty
             o.DoneTime = Now
             o.LastEvent = "TRADE"
-            Publish(o)
+            PublishEvent(o, qty)
         End If
     End Sub
 
@@ -406,7 +407,7 @@ Public Class Broker
         o.LastEvent = "CANCEL_OK"
         If o.Outstanding = 0 Then o.WithdrawTime = Now
         o.Seq += 1
-        Publish(o)
+        PublishEvent(o, qty)
         Return ""
     End Function
 
@@ -416,16 +417,46 @@ Public Class Broker
         Return {If(o.LastEvent = "TRADE", "DN", "WD"), "OG"}
     End Function
 
-    Private Sub Publish(ByVal o As Order)
+    ' A fill or withdrawal of qty: stock orders go out whole with qty as this event's done or reduced
+    ' quantity, foreign futures orders whole again; local futures
+    ' and stock options orders get a message of its own, as their order books (clsFutOrders,
+    ' clsOptOrders) book it on the parent: its own number, status DN or WD, fields 6 and 7 the
+    ' quantity of this event, field 11 the parent's number.
+    Private Sub PublishEvent(ByVal o As Order, ByVal qty As Long)
+        If o.Product.StartsWith("SATS") Then
+            Publish(o, String.Join(D, StockFields(o, qty)))
+            Return
+        End If
+        If o.Product <> "FATS" AndAlso o.Product <> "OATS" Then
+            Publish(o)
+            Return
+        End If
+        Dim trade As Boolean = o.LastEvent = "TRADE"
+        Dim f As List(Of String) = If(o.Product = "FATS", FuturesFields(o), OptionFields(o))
+        f(0) = CStr(nextNo)
+        nextNo += 1
+        f(6) = CStr(qty)
+        f(7) = CStr(qty)
+        f(8) = If(o.Product = "FATS", FutTime(Now), Now.ToString("M/d/yyyy h:mm:ss tt", inv))
+        f(9) = If(trade, "DN", "WD")
+        f(11) = CStr(o.No)
+        f(12) = If(trade, N(o.DonePrice), "0")
+        f(13) = "OG"
+        Publish(o, String.Join("|", f))
+    End Sub
+
+    ' Publishes the order's whole record, or the message given, on its order feed.
+    Private Sub Publish(ByVal o As Order, Optional ByVal message As String = Nothing)
         Dim feeder As String, record As String
         Dim keys As New List(Of String) From {o.Account}
         Select Case o.Product
-            Case "SATS" : feeder = "\RealTime\STKADVNET\STKADV25\" : record = String.Join(D, StockFields(o))
-            Case "SATSCC" : feeder = "\RealTime\STKADVNET\STKADVCC\" : record = String.Join(D, StockFields(o))
+            Case "SATS" : feeder = "\RealTime\STKADVNET\STKADV25\" : record = String.Join(D, StockFields(o, 0))
+            Case "SATSCC" : feeder = "\RealTime\STKADVNET\STKADVCC\" : record = String.Join(D, StockFields(o, 0))
             Case "FATS" : feeder = If(o.Game, "\RealTime\FUTADVGAM\", "\RealTime\FUTADVNET\") : record = String.Join("|", FuturesFields(o))
             Case "FF" : feeder = "\RealTime\FFADVNET\" : record = String.Join("|", FFFeedFields(o))
             Case Else : feeder = "\RealTime\OPTADV\" : record = String.Join("|", OptionFields(o)) : keys.Add("ALL")
         End Select
+        If message IsNot Nothing Then record = message
         For Each key As String In keys
             Try
                 FeedServer.Publish(feeder & key, New Dictionary(Of String, String) From {{"P1", record}})
@@ -476,12 +507,14 @@ Public Class Broker
         Return If(reason = "", "STATUS_OK", reason)
     End Function
 
-    ' 25 fields as the STKADV feed and the recover call carry them (31 for China Connect recovery).
-    Private Function StockFields(ByVal o As Order) As List(Of String)
+    ' 25 fields as the STKADV feed and the recover call carry them (31 for China Connect recovery). On
+    ' the feed the done and reduced quantities are those of this event (eventQty), which the client
+    ' adds up; the recover call (eventQty -1) carries the order's totals.
+    Private Function StockFields(ByVal o As Order, Optional ByVal eventQty As Long = -1) As List(Of String)
         Dim bkr As String = If(o.Product = "SATSCC", data.Setting("ccbroker", "6824"), data.Setting("broker", "6825"))
         Return New List(Of String) From {o.LastEvent, CStr(o.No), CStr(o.No), CStr(o.Seq), o.Account, o.Code, If(o.Buy, "B", "A"),
             CStr(o.Qty), N(o.Price), If(o.Outstanding = 0 AndAlso o.Done > 0, "F", "P"), o.Entered.ToString("yyyy/M/d h:mm:ss tt", inv),
-            N(o.DonePrice), CStr(o.Done), CStr(o.Reduced), "0", o.Msg, o.AE, o.InputBy, If(o.Buy, bkr, ""), If(o.Buy, "", bkr),
+            N(o.DonePrice), CStr(If(eventQty < 0, o.Done, If(o.LastEvent = "TRADE", eventQty, 0))), CStr(If(eventQty < 0, o.Reduced, If(o.LastEvent = "CANCEL_OK", eventQty, 0))), "0", o.Msg, o.AE, o.InputBy, If(o.Buy, bkr, ""), If(o.Buy, "", bkr),
             CStr(o.Outstanding), o.WithdrawnBy, CStr(o.No), bkr, o.No & "-" & o.Seq}
     End Function
 

@@ -1,15 +1,22 @@
 ' Stand-in for the broker's back-office data, part of BrokerServer (not the broker's code): the small
 ' plain-text tables of the data folder (one record a line, fields split by "|", "#" starts a comment;
-' settings.txt holds key=value lines). data/README.txt names the tables.
+' settings.txt holds key=value lines). data/README.txt names the tables. A file changed while the
+' server runs is read again at its next use.
 Imports System.Globalization
 
 Public Class BrokerData
     Public ReadOnly Folder As String
     Private ReadOnly tables As New Dictionary(Of String, List(Of String()))(StringComparer.OrdinalIgnoreCase)
     Private ReadOnly settings As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+    Private ReadOnly readAt As New Dictionary(Of String, Date)(StringComparer.OrdinalIgnoreCase)
 
     Public Sub New(ByVal dataDir As String)
         Folder = dataDir
+        ReadSettings()
+    End Sub
+
+    Private Sub ReadSettings()
+        settings.Clear()
         For Each line As String In ReadLines("settings.txt")
             Dim i As Integer = line.IndexOf("="c)
             If i > 0 Then settings(line.Substring(0, i).Trim()) = line.Substring(i + 1).Trim()
@@ -19,6 +26,7 @@ Public Class BrokerData
     Private Function ReadLines(ByVal name As String) As List(Of String)
         Dim lines As New List(Of String)
         Dim file As String = Path.Combine(Folder, name)
+        readAt(name) = IO.File.GetLastWriteTimeUtc(file)
         If Not IO.File.Exists(file) Then Return lines
         For Each line As String In IO.File.ReadAllLines(file, Encoding.UTF8)
             If line.Trim() <> "" AndAlso Not line.TrimStart().StartsWith("#") Then lines.Add(line)
@@ -29,7 +37,7 @@ Public Class BrokerData
     ' The rows of table "name" (file name.txt), each cut into its trimmed fields.
     Public Function Table(ByVal name As String) As List(Of String())
         SyncLock tables
-            If Not tables.ContainsKey(name) Then
+            If Not tables.ContainsKey(name) OrElse Changed(name & ".txt") Then
                 Dim rows As New List(Of String())
                 For Each line As String In ReadLines(name & ".txt")
                     rows.Add(Array.ConvertAll(line.Split("|"c), Function(f) f.Trim()))
@@ -48,7 +56,15 @@ Public Class BrokerData
         Return Nothing
     End Function
 
+    ' Whether the file was written since it was read.
+    Private Function Changed(ByVal name As String) As Boolean
+        Return IO.File.GetLastWriteTimeUtc(Path.Combine(Folder, name)) <> readAt(name)
+    End Function
+
     Public Function Setting(ByVal key As String, Optional ByVal defaultValue As String = "") As String
+        SyncLock tables
+            If Changed("settings.txt") Then ReadSettings()
+        End SyncLock
         Return If(settings.ContainsKey(key), settings(key), defaultValue)
     End Function
 

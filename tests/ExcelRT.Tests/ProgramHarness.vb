@@ -18,6 +18,9 @@ Public Module ProgramHarness
         If Broker IsNot Nothing Then Exit Sub
         Dim dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "excelrt-broker-" & Path.GetRandomFileName())).FullName
         Broker = New BrokerFixture(BrokerFixture.FreePort(), BrokerFixture.FreePort(), BrokerFixture.CopyData(dir))
+        ' The program and the stand-in end with the test run (a program left running keeps it open).
+        AddHandler AppDomain.CurrentDomain.DomainUnload, AddressOf EndRun
+        AddHandler AppDomain.CurrentDomain.ProcessExit, AddressOf EndRun
         Environment.SetEnvironmentVariable("EXCELRT_GUIDANCE", Broker.GuidanceUrl)
         modGlobal.guidanceAddressArray = {Broker.GuidanceUrl}
         ' A fresh start: no settings or lists of an earlier run.
@@ -60,7 +63,7 @@ Public Module ProgramHarness
         Click(fDisclaimer, "btnAccept")
         Assert.True(WaitFor(Function() fMessage.Visible), "the broker's message is not shown")
         Click(fMessage, "btnConfirm")
-        Assert.True(WaitFor(Function() fMain.Visible AndAlso Not fInitialize.Visible, 60), "the main window is not shown")
+        Assert.True(WaitFor(Function() fMain.Visible AndAlso Not fInitialize.Visible AndAlso DdeValue("System", "Status").EndsWith("~:~Ready"), 60), "the main window is not loaded")
     End Sub
 
     ' The main window of a running program, started for the first test that needs one.
@@ -133,6 +136,11 @@ Public Module ProgramHarness
         Answer = previous
     End Sub
 
+    Private Sub EndRun(ByVal sender As Object, ByVal e As EventArgs)
+        [Stop]()
+        Broker.Dispose()
+    End Sub
+
     Public Function MessagesSeen() As String
         SyncLock Messages
             Return String.Join(" | ", Messages)
@@ -155,4 +163,44 @@ Public Module ProgramHarness
             End If
         Next
     End Sub
+    ' Every value given to the items of a DDE topic, in order, from the first call on (a linked
+    ' spreadsheet sees each in turn; DdeValue keeps only the last): the topic's table of kept values
+    ' is swapped once for one that also records what is set.
+    Public Function DdeHistory(ByVal topic As String) As DdeRecord
+        Dim topics As Hashtable = CType(GetType(clsDC2DDE).GetField("DDEform", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(cDCr2dde), Hashtable)
+        Dim kept As Reflection.FieldInfo = GetType(VBDDE.DDERM).GetField("values", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Dim server As VBDDE.DDERM = CType(topics(topic), VBDDE.DDERM)
+        SyncLock server
+            If TypeOf kept.GetValue(server) IsNot DdeRecord Then kept.SetValue(server, New DdeRecord(CType(kept.GetValue(server), Hashtable)))
+            Return CType(kept.GetValue(server), DdeRecord)
+        End SyncLock
+    End Function
+
+    Public Class DdeRecord
+        Inherits Hashtable
+        Private ReadOnly seen As New List(Of KeyValuePair(Of String, String))
+
+        Public Sub New(ByVal values As Hashtable)
+            MyBase.New(values)
+        End Sub
+
+        Default Public Overrides Property Item(ByVal key As Object) As Object
+            Get
+                Return MyBase.Item(key)
+            End Get
+            Set(ByVal value As Object)
+                SyncLock seen
+                    seen.Add(New KeyValuePair(Of String, String)(CStr(key), CStr(value)))
+                End SyncLock
+                MyBase.Item(key) = value
+            End Set
+        End Property
+
+        ' The values the item took, oldest first.
+        Public Function ValuesOf(ByVal item As String) As List(Of String)
+            SyncLock seen
+                Return seen.Where(Function(kv) kv.Key = item).Select(Function(kv) kv.Value).ToList()
+            End SyncLock
+        End Function
+    End Class
 End Module
