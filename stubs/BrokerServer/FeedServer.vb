@@ -42,6 +42,12 @@ Public Module FeedServer
                 Dim p As Integer = f(i).IndexOf("="c)
                 r.Fields(f(i).Substring(0, p)) = f(i).Substring(p + 1)
             Next
+            ' An option's expiry given as days from today (expiry=+15) is sent as P4, P5 and P6.
+            If r.Fields.ContainsKey("expiry") Then
+                Dim d As Date = Date.Today.AddDays(CInt(r.Fields("expiry")))
+                r.Fields("P4") = CStr(d.Year) : r.Fields("P5") = CStr(d.Month) : r.Fields("P6") = CStr(d.Day)
+                r.Fields.Remove("expiry")
+            End If
             records.Add(r)
         Next
         listener = New Net.Sockets.TcpListener(IPAddress.Loopback, port)

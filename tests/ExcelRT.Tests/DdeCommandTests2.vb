@@ -222,6 +222,9 @@ Public Class DdeCommandTests2
     Public Sub RecoverAllStockOptionsOrders_PushesTheOrders_ThenFinished()
         Dim price As String = UniquePrice(20)
         Run("TRADESTOCKOPTIONS~:~Accode=O10001~:~Code=HEX330X6~:~Side=A~:~Qty=4~:~Price=" & price & "~:~OpenClose=CLOSE")
+        ' The order feed's row of the new order first: one the feed books while the recovery runs is
+        ' already in the fresh order book, and the recovery leaves it out.
+        Pushed("OPT_CB", "CB", "|", Function(f) f("Price") = price)
         Dim before As Integer = DdeHistory("Trade").ValuesOf("STOCKOPTIONS_ORDER_CB").Count
         Assert.Equal("COMMAND_SUCCESS", Run("RECOVERALLSTOCKOPTIONSORDERS"))
         Dim rows As List(Of String) = DdeHistory("Trade").ValuesOf("STOCKOPTIONS_ORDER_CB").Skip(before).ToList()
@@ -355,20 +358,29 @@ Public Class DdeCommandTests2
     End Sub
 
     ' Intraday bars: every minute from the first bar on, the minutes without a trade filled with the
-    ' last close and no volume, then FINISHED.
+    ' last close and no volume, then FINISHED. The day's bars are asked for at 10:00 of the
+    ' broker's clock (its clock offset set so), whatever the time of this run.
     <Fact>
     Public Sub GetMinuteHistTorrito_Intraday_FillsTheMinutesWithoutTrades()
-        Dim before As Integer = DdeHistory("Trade").ValuesOf("TORRITO_HIST").Count
-        Assert.Equal("COMMAND_SUCCESS", Run("GETMINUTEHISTTORRITO~:~Code=HSIZ6~:~Type=INTRADAY"))
-        Dim rows As List(Of String) = DdeHistory("Trade").ValuesOf("TORRITO_HIST").Skip(before).ToList()
+        Dim settings As String = Path.Combine(Broker.DataDir, "settings.txt")
+        Dim saved As String = File.ReadAllText(settings)
+        Dim rows As List(Of String)
+        Try
+            File.WriteAllText(settings, saved & vbLf & "clockoffset=" & CLng((Today.AddHours(10) - Now).TotalSeconds) & vbLf)
+            File.SetLastWriteTimeUtc(settings, Date.UtcNow.AddSeconds(5))
+            Dim before As Integer = DdeHistory("Trade").ValuesOf("TORRITO_HIST").Count
+            Assert.Equal("COMMAND_SUCCESS", Run("GETMINUTEHISTTORRITO~:~Code=HSIZ6~:~Type=INTRADAY"))
+            rows = DdeHistory("Trade").ValuesOf("TORRITO_HIST").Skip(before).ToList()
+        Finally
+            File.WriteAllText(settings, saved)
+            File.SetLastWriteTimeUtc(settings, Date.UtcNow.AddSeconds(10))
+        End Try
         Assert.Equal("FINISHED", rows.Last())
         Dim bars = rows.Take(rows.Count - 1).Select(Function(v) Fields(v, "|")).ToList()
-        If Now.TimeOfDay > New TimeSpan(9, 20, 0) Then
-            Assert.Equal({"25800", "25830", "25790", "25820", "1520"}, {bars(0)("Open"), bars(0)("High"), bars(0)("Low"), bars(0)("Close"), bars(0)("Vol")})
-            Assert.EndsWith(" 09:14:00", bars(0)("Time"))
-            Dim filler = bars.First(Function(b) b("Vol") = "0")
-            Assert.Equal({"25855", "25855", "25855", "25855"}, {filler("Open"), filler("High"), filler("Low"), filler("Close")})
-        End If
+        Assert.Equal({"25800", "25830", "25790", "25820", "1520"}, {bars(0)("Open"), bars(0)("High"), bars(0)("Low"), bars(0)("Close"), bars(0)("Vol")})
+        Assert.EndsWith(" 09:14:00", bars(0)("Time"))
+        Dim filler = bars.First(Function(b) b("Vol") = "0")
+        Assert.Equal({"25855", "25855", "25855", "25855"}, {filler("Open"), filler("High"), filler("Low"), filler("Close")})
         For i As Integer = 1 To bars.Count - 1
             Assert.True(Date.ParseExact(bars(i)("Time"), "dd/MM/yyyy HH:mm:ss", Nothing) > Date.ParseExact(bars(i - 1)("Time"), "dd/MM/yyyy HH:mm:ss", Nothing), bars(i)("Time"))
         Next

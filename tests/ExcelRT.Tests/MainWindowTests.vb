@@ -121,6 +121,9 @@ Public Class MainWindowTests
         ProgramHarness.Answer = answer
         Try
             Dim seen As Integer = Messages.Count
+            ' The broker's time comes in whole seconds: asked for just after a second begins, the
+            ' one clock is not seen a second ahead of itself.
+            Threading.Thread.Sleep(1000 - Date.UtcNow.Millisecond)
             Click(fMain, "btnClock")
             Assert.True(OnUI(Function() fClock.Visible))
             Dim prompts As List(Of String) = MessagesSince(seen)

@@ -217,7 +217,7 @@ Public Class MonitorTests
     End Sub
 
     ' Volatility and greeks on the option's topic, from the mid prices of the option and of its
-    ' underlying (which must be monitored too); expiry 30 Dec 2026 in the stand-in's data.
+    ' underlying (which must be monitored too); expiry 15 days from today in the stand-in's data.
     <Theory>
     <InlineData(Local, "HSI26000L6", Local, "HSIZ6", "Please subscribe HSIZ6", 1)>
     <InlineData(Local, "HSI25000X6", Local, "HSIZ6", "Please subscribe HSIZ6", -1)>
