@@ -15,8 +15,9 @@ export MONO_IOMAP=all
 export MONO_PATH="$PWD/bin"
 export EXCELRT_GUIDANCE="http://127.0.0.1:$WEB_PORT/ats/ddeip.asp"   # the guidance page: the stand-in
 mkdir -p "$HOME/.mono/registry/CurrentUser/console"                   # Windows always has HKCU\Console
-server=stubs/BrokerServer/bin/Debug/net48/BrokerServer.exe
-serve() { curl -s -o /dev/null "$EXCELRT_GUIDANCE" || { mono "$server" "$WEB_PORT" "$FEED_PORT" & sleep 2; }; }
+# The stand-in reads stubs/BrokerServer/data, so edits there take effect without a rebuild.
+server=("$PWD/stubs/BrokerServer/bin/Debug/net48/BrokerServer.exe" "$WEB_PORT" "$FEED_PORT" "$PWD/stubs/BrokerServer/data")
+serve() { curl -s -o /dev/null "$EXCELRT_GUIDANCE" || { mono "${server[@]}" & sleep 2; }; }
 # Without a display, the windows open on Xvfb display :42 (kept for later starts; screenshots:
 # DISPLAY=:42 import -window root shot.png), with a window manager, which activates the forms (the
 # launcher starts its job on activation).
@@ -30,9 +31,10 @@ if [ -z "${DISPLAY:-}" ]; then
 fi
 what=${1:-}; shift || true
 case "$what" in
-  server) exec mono "$server" "$WEB_PORT" "$FEED_PORT" ;;
-  main) serve; mono "bin/Excel RealTime.exe" "$@" ;;
-  launcher) serve; mono bin/ExcelRT_Launcher.exe "$@" ;;
+  server) exec mono "${server[@]}" ;;
+  # Started from bin/, their install folder (as a shortcut does): the update files land there.
+  main) serve; cd bin; mono "Excel RealTime.exe" "$@" ;;
+  launcher) serve; cd bin; mono ExcelRT_Launcher.exe "$@" ;;
   close) mono bin/ExcelRT_Launcher.exe -close ;;
   uninstall) PATH="$PWD/stubs/msiexec:$PATH" mono bin/Uninstall.exe ;;
   *) sed -n '2,8p' "$0"; exit 2 ;;

@@ -1,10 +1,12 @@
 #!/usr/bin/env bash
-# Installs what is missing (Mono, Xvfb, a window manager and compositor for the start commands), builds every part, the stand-ins and the tests, and runs the tests.
+# Installs what is missing (Mono, Xvfb, a window manager and compositor for the start commands, a
+# Chinese font that fits the buttons' captions), builds every part, the stand-ins and the tests, and runs the tests.
 set -euo pipefail
 cd "$(dirname "$0")"
-if ! command -v mono >/dev/null || ! command -v xvfb-run >/dev/null || ! command -v openbox >/dev/null || ! command -v xcompmgr >/dev/null; then
+if ! command -v mono >/dev/null || ! command -v xvfb-run >/dev/null || ! command -v openbox >/dev/null || ! command -v xcompmgr >/dev/null \
+  || [ -z "$(fc-list "WenQuanYi Zen Hei" 2>/dev/null)" ]; then
   apt-get update -qq
-  DEBIAN_FRONTEND=noninteractive apt-get install -y -qq mono-complete xvfb openbox xcompmgr >/dev/null
+  DEBIAN_FRONTEND=noninteractive apt-get install -y -qq mono-complete xvfb openbox xcompmgr fonts-wqy-zenhei >/dev/null
 fi
 dotnet build ExcelRT.slnx -nologo -v:q
 # The xunit console runner sits beside the programs, so Application.StartupPath is their folder.
@@ -30,5 +32,7 @@ for c in $classes; do
   passed=$((passed + total - f - sk)); failed=$((failed + f + errors)); skipped=$((skipped + sk))
   [ $code -ne 0 ] && rc=1
 done
+# bin/ is left as the build left it: no settings, lists or logs of the tests for the next start.
+rm -rf CONFIG DATA Log
 echo "$passed passed, $failed failed, $skipped skipped"
 exit $rc

@@ -35,12 +35,17 @@ Public Class BrokerFixture
         End Get
     End Property
 
-    Public Shared Function FreePort() As Integer
-        Dim l As New TcpListener(IPAddress.Loopback, 0)
-        l.Start()
-        Dim port As Integer = CType(l.LocalEndpoint, IPEndPoint).Port
-        l.Stop()
-        Return port
+    ' Two free ports for the web service and the feeds, chosen while both are held (so not the same).
+    Public Shared Function FreePorts() As Integer()
+        Dim held = {New TcpListener(IPAddress.Loopback, 0), New TcpListener(IPAddress.Loopback, 0)}
+        For Each l As TcpListener In held
+            l.Start()
+        Next
+        Dim ports = held.Select(Function(l) CType(l.LocalEndpoint, IPEndPoint).Port).ToArray()
+        For Each l As TcpListener In held
+            l.Stop()
+        Next
+        Return ports
     End Function
 
     ' A copy of the stand-in's data folder in dir, for a test to change.

@@ -61,7 +61,8 @@ Public Class LauncherUpdateTests
             File.WriteAllText(Path.Combine(appPath, program), "#!/bin/sh" & vbLf & "echo ""$@"" > """ & Path.Combine(work, "started.txt") & """" & vbLf)
             Process.Start("chmod", "+x """ & Path.Combine(appPath, program) & """").WaitForExit()
 
-            Using broker As New BrokerFixture(BrokerFixture.FreePort(), BrokerFixture.FreePort(), data)
+            Dim ports = BrokerFixture.FreePorts()
+            Using broker As New BrokerFixture(ports(0), ports(1), data)
                 Environment.SetEnvironmentVariable("EXCELRT_GUIDANCE", broker.GuidanceUrl)
                 ExcelRT_Launcher.modGlobal.guidanceAddressArray = {broker.GuidanceUrl} ' as the setting gives it at the start
                 ExcelRT_Launcher.modGlobal.refArgs = {"ExcelRT_Launcher.exe", "-O", "SATS", "USER01"}

@@ -26,7 +26,8 @@ Public Class PriceFeedTests
     End Class
 
     Private Shared Function StartBroker() As BrokerFixture
-        Dim broker As New BrokerFixture(BrokerFixture.FreePort(), BrokerFixture.FreePort(), Path.Combine(BrokerFixture.ServerDir, "data"))
+        Dim ports = BrokerFixture.FreePorts()
+        Dim broker As New BrokerFixture(ports(0), ports(1), Path.Combine(BrokerFixture.ServerDir, "data"))
         SEHKFeedIP = "127.0.0.1:" & broker.FeedPort
         PMP_Is_SSL = False
         Return broker

@@ -17,7 +17,8 @@ Public Module ProgramHarness
     Public Sub UseBroker()
         If Broker IsNot Nothing Then Exit Sub
         Dim dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "excelrt-broker-" & Path.GetRandomFileName())).FullName
-        Broker = New BrokerFixture(BrokerFixture.FreePort(), BrokerFixture.FreePort(), BrokerFixture.CopyData(dir))
+        Dim ports = BrokerFixture.FreePorts()
+        Broker = New BrokerFixture(ports(0), ports(1), BrokerFixture.CopyData(dir))
         ' The program and the stand-in end with the test run (a program left running keeps it open).
         AddHandler AppDomain.CurrentDomain.DomainUnload, AddressOf EndRun
         AddHandler AppDomain.CurrentDomain.ProcessExit, AddressOf EndRun

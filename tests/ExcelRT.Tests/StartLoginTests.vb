@@ -343,7 +343,8 @@ Public Class StartLoginTests
     Public Sub ConnectionStatus_TurnsRed_WhenTheBrokerGoesAway_AndTheHeartbeatConnectsAgain()
         UseBroker()
         Dim dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "excelrt-broker-" & Path.GetRandomFileName())).FullName
-        Dim own As New BrokerFixture(BrokerFixture.FreePort(), BrokerFixture.FreePort(), BrokerFixture.CopyData(dir))
+        Dim ports = BrokerFixture.FreePorts()
+        Dim own As New BrokerFixture(ports(0), ports(1), BrokerFixture.CopyData(dir))
         Try
             guidanceAddressArray = {own.GuidanceUrl}
             StartWithCodesOnEachTab()
