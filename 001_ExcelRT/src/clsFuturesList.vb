@@ -28,13 +28,11 @@ Public Class clsFuturesList
     End Sub
 
     ''' <summary>
-    ''' Adds one contract code with empty previous close and delta. An empty code is not added.
+    ''' Adds one contract code with empty previous close and delta.
     ''' </summary>
-    Public Function Add(ByVal data As String) As Boolean
-        If IsNothing(data) OrElse data = "" Then Return False
+    Public Sub Add(ByVal data As String)
         list.Add(New clsSimpleFuturesList(data))
-        Return True
-    End Function
+    End Sub
 
     Public Function FuturesCodes() As StringCollection
         Dim codes As New StringCollection

@@ -6,10 +6,6 @@ Public Class clsOptionsList
 
     Private list As Collection
 
-    Public Sub New()
-        list = New Collection
-    End Sub
-
     ''' <summary>
     ''' Nothing or a single item gives an empty list. A last record with fewer than 5 fields is
     ''' not read.

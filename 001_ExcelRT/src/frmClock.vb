@@ -1,7 +1,3 @@
-Imports System
-Imports System.Windows.Forms
-Imports System.Resources
-
 ''' <summary>
 ''' Shown after a clock synchronisation: the machine's date and time, updated every second while
 ''' the window is visible. Closing it only hides it, so it can be shown again.

@@ -1,7 +1,3 @@
-Imports System
-Imports System.Windows.Forms
-Imports System.Resources
-
 ''' <summary>
 ''' Shown right after login with the broker's agreement. Accepting leads on to the broker's
 ''' message (fMessage); declining, or closing this window, ends the application.

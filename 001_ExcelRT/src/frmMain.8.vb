@@ -37,8 +37,7 @@ Partial Public Class frmMain
     End Structure
 
     ''' <summary>
-    ''' Sets the system clock to value, taken as UTC. A refusal by the system (a zero result, or no
-    ''' kernel32 at all) is logged as synSystemTime logs its own failures.
+    ''' Sets the system clock to value, taken as UTC.
     ''' </summary>
     Private Sub SetWindowsClock(ByVal value As DateTime)
         Dim st As SYSTEMTIME
@@ -50,13 +49,7 @@ Partial Public Class frmMain
         st.wMinute = CShort(value.Minute)
         st.wSecond = CShort(value.Second)
         st.wMilliseconds = CShort(value.Millisecond)
-        Try
-            If SetSystemTime(st) = 0 Then
-                writeError("frmMain - SetWindowsClock: the system refused the time " & value.ToString("yyyy-MM-dd HH:mm:ss"), False)
-            End If
-        Catch ex As Exception
-            writeError("frmMain - SetWindowsClock: " & ex.Message, False)
-        End Try
+        SetSystemTime(st)
     End Sub
 
     ''' <summary>

@@ -12,7 +12,7 @@ Imports System.Security.Cryptography.X509Certificates
 
 Module modGlobal
     Public DDESws As DDESWebServ.DDERM
-    Public ReadOnly DDEStestingWS As String = If(Environ("EXCELRT_GUIDANCE") <> "", "", "https://dde.broker.example/DDEws/DDERM.asmx")
+    Public Const DDEStestingWS As String = "https://dde.broker.example/DDEws/DDERM.asmx"
 
     Public isTesting As Boolean = False
 

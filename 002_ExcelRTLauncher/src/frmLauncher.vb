@@ -212,9 +212,9 @@ Partial Public Class frmLauncher
             sr = Nothing
             aRequest.Dispose()
         Catch ex As WebException
-            SOAPAddress.Item("DDES") = DDEStestingWS
+            SOAPAddress.Item("DDES") = "https://dde.example/DDEws/DDERM.asmx"
         Catch ex As Exception
-            SOAPAddress.Item("DDES") = DDEStestingWS
+            SOAPAddress.Item("DDES") = "https://dde.example/DDEws/DDERM.asmx"
         End Try
 
 

@@ -4,7 +4,7 @@ Imports System.Net
 
 Module modGlobal
 
-    Public ReadOnly DDEStestingWS As String = If(Environ("EXCELRT_GUIDANCE") <> "", "", "https://dde.example/DDEws/DDERM.asmx")
+    Public Const DDEStestingWS As String = "https://dde.example/DDEws/DDERM.asmx"
 
     Public aCookie As New CookieContainer
     Public isTesting As Boolean = False

@@ -3,7 +3,7 @@
 ' this server keeps. An entered order gets the next number; modify, reduce, cancel and withdraw change
 ' it; each change is published on the order feed (FeedServer.Publish) in the layout the order-update
 ' handlers read; recover calls return the orders; positions and balances follow from data and orders.
-' Replies are in the formats the callers parse (see notes/WEBSERVICE.md); GFATS_* serve as FATS_*.
+' Replies are in the formats the callers parse; GFATS_* serve as FATS_*.
 Imports System.Globalization
 Imports System.Xml
 

@@ -104,8 +104,8 @@ Public Class MainWindowTests
     End Sub
 
     ' The broker's clock runs offset seconds ahead; a difference is put to the user, whose Yes has the
-    ' program set the PC clock (which this machine refuses: the program logs it); the clock window
-    ' follows either way.
+    ' program set the PC clock (this machine has no kernel32: synSystemTime logs the failure and shows
+    ' no clock window); otherwise the clock window follows.
     <Theory>
     <InlineData(0, DialogResult.Yes)>
     <InlineData(3600, DialogResult.No)>
@@ -115,8 +115,9 @@ Public Class MainWindowTests
         Dim settings As String = Path.Combine(Broker.DataDir, "settings.txt")
         Dim settings0 As String = File.ReadAllText(settings)
         Dim log As String = Path.Combine(Application.StartupPath, "Log", "Error_" & Today.DayOfWeek.ToString() & ".log")
-        Dim setTries As Func(Of Integer) = Function() If(File.Exists(log), File.ReadAllLines(log).Count(Function(l) l.Contains("SetWindowsClock")), 0)
+        Dim setTries As Func(Of Integer) = Function() If(File.Exists(log), File.ReadAllLines(log).Count(Function(l) l.Contains("frmMain - synSystemTime")), 0)
         Dim tries0 As Integer = setTries()
+        Dim sets As Boolean = offset <> 0 AndAlso answer = DialogResult.Yes
         File.WriteAllText(settings, Regex.Replace(settings0, "(?m)^clockoffset=.*$", "clockoffset=" & offset))
         ProgramHarness.Answer = answer
         Try
@@ -125,7 +126,7 @@ Public Class MainWindowTests
             ' one clock is not seen a second ahead of itself.
             Threading.Thread.Sleep(1000 - Date.UtcNow.Millisecond)
             Click(fMain, "btnClock")
-            Assert.True(OnUI(Function() fClock.Visible))
+            Assert.Equal(Not sets, OnUI(Function() fClock.Visible))
             Dim prompts As List(Of String) = MessagesSince(seen)
             If offset = 0 Then
                 Assert.Empty(prompts)
@@ -135,9 +136,8 @@ Public Class MainWindowTests
                 Assert.True(m.Success, prompt)
                 Assert.InRange(CInt(m.Groups(1).Value), -offset, -offset + 1)
             End If
-            Assert.Equal(If(offset <> 0 AndAlso answer = DialogResult.Yes, 1, 0), setTries() - tries0)
-            Dim shown As Date = Date.ParseExact(OnUI(Function() fClock.lblTime.Text), "yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture)
-            Assert.InRange((Now - shown).TotalSeconds, -1, 3)
+            Assert.Equal(If(sets, 1, 0), setTries() - tries0)
+            If Not sets Then Assert.InRange((Now - Date.ParseExact(OnUI(Function() fClock.lblTime.Text), "yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture)).TotalSeconds, -1, 3)
         Finally
             File.WriteAllText(settings, settings0)
             ProgramHarness.Answer = DialogResult.None

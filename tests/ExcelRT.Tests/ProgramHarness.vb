@@ -98,7 +98,11 @@ Public Module ProgramHarness
     Public Function DdeValue(ByVal topic As String, ByVal item As String) As String
         Dim topics As Hashtable = CType(GetType(clsDC2DDE).GetField("DDEform", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(cDCr2dde), Hashtable)
         Dim server As VBDDE.DDERM = CType(topics(topic), VBDDE.DDERM)
-        Return If(server Is Nothing, Nothing, server.Item(item))
+        If server Is Nothing Then Return Nothing
+        Dim kept As Hashtable = CType(GetType(VBDDE.DDERM).GetField("values", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(server), Hashtable)
+        SyncLock kept
+            Return CStr(kept(item))
+        End SyncLock
     End Function
 
     ' Clicks the named control of a form, on the UI thread.

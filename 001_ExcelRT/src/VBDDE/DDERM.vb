@@ -1,5 +1,3 @@
-Imports System.Windows.Forms
-
 Namespace VBDDE
 
     ''' <summary>
@@ -46,17 +44,6 @@ Namespace VBDDE
                 ' Without a window system only the kept values serve.
             End Try
         End Sub
-
-        ''' <summary>
-        ''' The last value kept for an item, or Nothing if it has none.
-        ''' </summary>
-        Public ReadOnly Property Item(ByVal name As String) As String
-            Get
-                SyncLock values
-                    Return CStr(values(name))
-                End SyncLock
-            End Get
-        End Property
 
         ''' <summary>
         ''' The server window found by SendInitiate; zero when there is none.
@@ -201,7 +188,10 @@ Namespace VBDDE
 
         Private Sub onRequest(ByVal client As IntPtr, ByVal cf As Integer, ByVal aItem As Integer)
             Dim name As String = vbDDE.AtomName(aItem)
-            Dim value As String = Item(name)
+            Dim value As String
+            SyncLock values
+                value = CStr(values(name))
+            End SyncLock
             If cf = vbDDE.CF_TEXT AndAlso Not IsNothing(value) Then
                 vbDDE.GlobalDeleteAtom(CUShort(aItem))
                 postData(client, name, value, True, False)
