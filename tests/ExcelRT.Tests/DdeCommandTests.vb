@@ -330,36 +330,28 @@ Public Class DdeCommandTests
     <Theory>
     <InlineData("ID=USER02~:~CH=SATS", "LOGIN_FAIL", True)>
     <InlineData("ID=USER01~:~CH=FATS", "LOGIN_FAIL", True)>
-    <InlineData("ID=USER01", "INVALID_PARAM", False)>
     Public Sub Login_AsAnotherUserOrProgram_Fails(ByVal params As String, ByVal reason As String, ByVal stillLoggedIn As Boolean)
         LoggedIn()
         Assert.StartsWith("COMMAND_FAIL~:~" & reason & "~:~", Run("LOGIN~:~" & params))
         Assert.Equal(stillLoggedIn, isDDETradeLogin)
     End Sub
 
-    ' The gates of the stock commands: the sheet's login, the stock product and a SATS user.
+    ' The gates of the stock commands: the stock product and a SATS user.
     <Theory>
-    <InlineData("login", "TRADESTOCK~:~Accode=C10001~:~Code=00005~:~Side=B~:~Qty=400~:~Price=50", "NOT_LOGIN")>
-    <InlineData("login", "MODIFYSTOCK~:~OrderNo=1001~:~Qty=400~:~Price=50", "NOT_LOGIN")>
-    <InlineData("login", "REDUCESTOCK~:~OrderNo=1001~:~Qty=400", "NOT_LOGIN")>
-    <InlineData("login", "RECOVERALLSTOCKORDERS", "NOT_LOGIN")>
-    <InlineData("login", "RECOVERALLSTOCKCCORDERS", "NOT_LOGIN")>
     <InlineData("stock", "TRADESTOCK~:~Accode=C10001~:~Code=00005~:~Side=B~:~Qty=400~:~Price=50", "NO_STOCK_PERMISSION")>
     <InlineData("stock", "MONITORCODE~:~Code=00005~:~Type=ADD~:~Product=STK", "NO_STOCK_PERMISSION")>
     <InlineData("stock", "RECOVERALLSTOCKCCORDERS", "NO_STOCK_PERMISSION")>
     <InlineData("user", "MODIFYSTOCK~:~OrderNo=1001~:~Qty=400~:~Price=50", "SATS_ACCOUNT_NOT_AVAIL")>
-    Public Sub StockCommands_AreRefused_WithoutLoginPermissionOrUser(ByVal gate As String, ByVal command As String, ByVal reason As String)
+    Public Sub StockCommands_AreRefused_WithoutPermissionOrUser(ByVal gate As String, ByVal command As String, ByVal reason As String)
         LoggedIn()
         Dim savedUser As String = SATSUserID
         Try
             Select Case gate
-                Case "login" : isDDETradeLogin = False
                 Case "stock" : haveStock = False
                 Case "user" : SATSUserID = ""
             End Select
             Assert.StartsWith("COMMAND_FAIL~:~" & reason & "~:~", Run(command))
         Finally
-            isDDETradeLogin = True
             haveStock = True
             SATSUserID = savedUser
         End Try

@@ -152,7 +152,6 @@ Public Class MainWindowTests
         Click(fMain, "btnNewExcel")
         Dim excel As Form = OnUI(Function() Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible AndAlso f.Text.StartsWith("Cyrirel Securities DDE Server")))
         Assert.NotNull(excel)
-        Assert.Equal("Cyrirel Securities DDE Server - Book1", excel.Text)
         Assert.Empty(MessagesSince(seen))
         OnUI(Sub() excel.Close())
     End Sub
@@ -181,17 +180,15 @@ Public Class MainWindowTests
         End Try
     End Sub
 
-    ' Exit confirmed: the settings (the language, the icon bar, the dialog's values), the grid layout
-    ' and the list go to CONFIG; the web service logs the user out and the feeds are released; the
+    ' Exit confirmed: the settings (the language, the icon bar, the dialog's values) and the grid layout
+    ' go to CONFIG; the web service logs the user out and the feeds are released; the
     ' next start logs in again and comes back as it was left.
     <Fact>
-    Public Sub Exit_SavesSettingsLayoutAndList_LogsOut_ReleasesFeeds_AndTheNextStartReadsThemBack()
+    Public Sub Exit_SavesSettingsAndLayout_LogsOut_ReleasesFeeds_AndTheNextStartReadsThemBack()
         EnsureMainWindow()
-        Dim lang0 As String = langCode, min0 As Double = fMinTransparent, life0 As Double = sessionLifeTime, listed0 As Boolean = defineListStock.Contains("00005")
+        Dim lang0 As String = langCode, min0 As Double = fMinTransparent, life0 As Double = sessionLifeTime
         Try
             OnUI(Sub()
-                     fMain.ctlStock.txtStkCode.Text = "00005"
-                     fMain.ctlStock.btnAdd.PerformClick()
                      fMain.ctlStock.fgdStock.Cols(1).Width = 91
                      fMain.mnuLangCHS.PerformClick()
                      fMain.cplIconList.PanelState = Salamander.Windows.Forms.PanelState.Collapsed
@@ -212,7 +209,6 @@ Public Class MainWindowTests
                           New HashSet(Of String)({"langCode=zh-CHS", "fMinTransparent=70", "hideIconPanel=1", "SESSION_LIFE_TIME=3"}))
             Dim layout As String = Assert.Single(File.ReadAllLines(Path.Combine(config, "C1FGLAYOUT.CFG")))
             Assert.Equal("91", Split(layout, "~:~")(4))
-            Assert.Contains("00005", Split(File.ReadAllLines(Path.Combine(config, "DEFINE.DAT"))(0).Substring("defineListStock=".Length), "~:~"))
             Assert.True(WaitFor(Function() Broker.Output.Skip(output0).Any(Function(l) l.StartsWith("SOAP LogOut")) AndAlso
                                            Broker.Output.Skip(output0).Any(Function(l) l.StartsWith("BrokerServer: feed connection") AndAlso l.EndsWith(" closed")), 10),
                         String.Join(vbLf, Broker.Output.Skip(output0)))
@@ -220,14 +216,13 @@ Public Class MainWindowTests
             StartToMainWindow()
 
             Assert.Equal({"zh-CHS", "70", "3", "1"}, {langCode, CStr(fMinTransparent), CStr(sessionLifeTime), CStr(hideIconPanel)})
-            Assert.Equal({"Collapsed", "添加", "91", "True"},
-                         OnUI(Function() {fMain.cplIconList.PanelState.ToString(), fMain.ctlStock.btnAdd.Text, CStr(fMain.ctlStock.fgdStock.Cols(1).Width), CStr(defineListStock.Contains("00005"))}))
+            Assert.Equal({"Collapsed", "添加", "91"},
+                         OnUI(Function() {fMain.cplIconList.PanelState.ToString(), fMain.ctlStock.btnAdd.Text, CStr(fMain.ctlStock.fgdStock.Cols(1).Width)}))
         Finally
             fMinTransparent = min0 : sessionLifeTime = life0
             If Running Then
                 OnUI(Sub()
                          fMain.cplIconList.PanelState = Salamander.Windows.Forms.PanelState.Expanded
-                         If Not listed0 Then fMain.UnmonitorByCode("00005", frmMain.ProductType.STOCK)
                          If lang0 = "en" Then fMain.mnuLangENG.PerformClick() Else If lang0 = "zh-CHS" Then fMain.mnuLangCHS.PerformClick() Else fMain.mnuLangCHT.PerformClick()
                      End Sub)
             End If

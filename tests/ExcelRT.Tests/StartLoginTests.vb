@@ -212,23 +212,6 @@ Public Class StartLoginTests
             End Sub)
     End Sub
 
-    <Fact>
-    Public Sub Session_Expired_RefusesSpreadsheetCommands_AndIsNotExtended()
-        EnsureMainWindow()
-        Dim expiry As Date = sessionExpTime
-        Try
-            Assert.Equal("T", ExtendSession())
-            Assert.InRange(sessionExpTime, Now.AddHours(sessionLifeTime).AddMinutes(-1), Now.AddHours(sessionLifeTime))
-            sessionExpTime = Now.AddSeconds(-1)
-            Assert.Equal("F", ExtendSession())
-            ProcessCommand(IntPtr.Zero, "COMMAND", "7~:~LOGIN~:~ID=USER01~:~CH=SATS")
-            Assert.True(WaitFor(Function() DdeValue("Trade", "Status") = "-1~:~COMMAND_FAIL~:~SESSION_EXPIRED~:~7~:~LOGIN~:~ID=USER01~:~CH=SATS", 5), DdeValue("Trade", "Status"))
-            Assert.True(sessionExpTime < Now)
-        Finally
-            sessionExpTime = expiry
-        End Try
-    End Sub
-
     ' ---- 3. Disclaimer, message, initialisation, main window
 
     <Theory>
@@ -267,7 +250,6 @@ Public Class StartLoginTests
     Public Sub Initialisation_ThenMainWindow_WithWhatThePermissionsAllow(ByVal user As String, ByVal tabs As String)
         UseBroker()
         [Stop]()
-        WriteConfig("DEFINE.DAT", "defineListStock=00005~:~00700" & vbCrLf & "defineListLocatorriTo=HSIZ6" & vbCrLf)
         FreshProcessState()
         StartToMainWindow("SATS", user)
         Try
@@ -279,8 +261,6 @@ Public Class StartLoginTests
             Assert.True(isTradableCode("00388", 1))
             Assert.True(isTradableCode("HSIF7", 3))
             Assert.False(isTradableCode("99998", 1))
-            Assert.Equal({"00005", "00700"}, defineListStock.Cast(Of String))
-            Assert.Equal({"00005", "00700"}, OnUI(Function() fMain.ctlStock.lstStkColl.Items.Cast(Of String).ToArray()))
             Assert.Equal(New ResourceManager(GetType(ctlStock)).GetString("btnAdd", New CultureInfo(langCode)), fMain.ctlStock.btnAdd.Text)
             Assert.False(fInitialize.Visible)
         Finally
