@@ -186,9 +186,11 @@ Public Class MainWindowTests
     <Fact>
     Public Sub Exit_SavesSettingsAndLayout_LogsOut_ReleasesFeeds_AndTheNextStartReadsThemBack()
         EnsureMainWindow()
-        Dim lang0 As String = langCode, min0 As Double = fMinTransparent, life0 As Double = sessionLifeTime
+        Dim lang0 As String = langCode, min0 As Double = fMinTransparent, life0 As Double = sessionLifeTime, listed0 As Boolean = defineListStock.Contains("00005")
         Try
             OnUI(Sub()
+                     fMain.ctlStock.txtStkCode.Text = "00005" ' a code, so a feed is open
+                     fMain.ctlStock.btnAdd.PerformClick()
                      fMain.ctlStock.fgdStock.Cols(1).Width = 91
                      fMain.mnuLangCHS.PerformClick()
                      fMain.cplIconList.PanelState = Salamander.Windows.Forms.PanelState.Collapsed
@@ -223,6 +225,7 @@ Public Class MainWindowTests
             If Running Then
                 OnUI(Sub()
                          fMain.cplIconList.PanelState = Salamander.Windows.Forms.PanelState.Expanded
+                         If Not listed0 Then fMain.UnmonitorByCode("00005", frmMain.ProductType.STOCK)
                          If lang0 = "en" Then fMain.mnuLangENG.PerformClick() Else If lang0 = "zh-CHS" Then fMain.mnuLangCHS.PerformClick() Else fMain.mnuLangCHT.PerformClick()
                      End Sub)
             End If
