@@ -245,7 +245,7 @@ Partial Module modDDECmdProceed
         ' back to the feed.
         If IsNothing(lastPrice) OrElse lastPrice = 0 OrElse IsNothing(lotSize) OrElse lotSize = 0 Then
             Dim priceInfo() As String
-            Dim lastPriceStr As String = DDESws.SATS_GetLastPrice(CInt(stkCode))
+            Dim lastPriceStr As String = DDESws.SATS_GetLastPrice(CInt(Regex.Replace(stkCode, "\.SZ$", "")))
             priceInfo = Split(lastPriceStr, DELIMITER)
             lastPrice = CDbl(priceInfo(0))
             lotSize = CInt(priceInfo(1))

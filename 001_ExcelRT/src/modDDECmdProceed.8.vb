@@ -144,10 +144,9 @@ Partial Module modDDECmdProceed
                         withdrawnBy = listOrder(index + 20).Trim
                         refcode = listOrder(index + 21).Trim
 
-                        ' Passed in the order of the feed record that processFFUpdate reads.
-                        ordList = clsFutOrders.UpdateFFTrade(orderNo, orderNo, remark, code, refNo, accno, boardtype, _
-                        code, partialQty, lastMatchedQty, "", minTick, position, uniqueID, executetime, enterdateStr, withdrawnTime, status, message, _
-                                                             inputBy, withdrawnBy, refcode, True)
+                        ordList = clsFutOrders.UpdateFFTrade(orderNo, refNo, remark, code, codeName, position, _
+                        boardtype, status, partialQty, lastMatchedQty, lotsize, minTick, minLot, uniqueID, enterdateStr, executetime, withdrawnTime, message, _
+                                                             accno, inputBy, withdrawnBy, refcode, True)
 
                         For Each ord In ordList
                             statusStr = ""

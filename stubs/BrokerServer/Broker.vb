@@ -708,13 +708,12 @@ Public Class Broker
             FFTime(o.DoneTime), FFTime(o.Entered), FFTime(o.WithdrawTime), FFStatus(o), o.Msg, o.InputBy, o.WithdrawnBy, ""}
     End Function
 
-    ' 22 fields of FFAllOrder: order no, reference, account, remark, contract, buy (1/0), qty (less
-    ' what was reduced), side, status, done qty, last done qty, lot, price, stop price, order type,
-    ' entry, execution and withdrawal times, message, input by, withdrawn by, reference code.
+    ' 22 fields of FFAllOrder, as RECOVERALLFFUTURESORDERS passes them on to UpdateFFTrade: the first
+    ' 21 fields of the FFADV feed with the account inserted at index 2.
     Private Function FFRecord(ByVal o As Order) As List(Of String)
-        Return New List(Of String) From {CStr(o.No), CStr(o.No), o.Account, "", o.Code, If(o.Buy, "1", "0"), CStr(o.Qty - o.Reduced), If(o.Buy, "B", "S"), FFStatus(o),
-            CStr(o.Done), CStr(o.Done), "1", N(o.Price), N(o.Price), CStr(o.OrderType), FFTime(o.Entered), FFTime(o.DoneTime),
-            FFTime(o.WithdrawTime), o.Msg, o.InputBy, o.WithdrawnBy, ""}
+        Dim r As List(Of String) = FFFeedFields(o)
+        r.Insert(2, o.Account)
+        Return r.Take(22).ToList()
     End Function
 
     ' exchange, contract, year, month, bought, sold, net, average buy, average sell, last, P/L, -.

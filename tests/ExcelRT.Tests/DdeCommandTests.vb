@@ -116,7 +116,7 @@ Public Class DdeCommandTests
     <Theory>
     <InlineData("STK", "00388", "Nominal")>
     <InlineData("FUT", "HSIF7", "LastPrice")>
-    <InlineData("OPT", "TCH420L6", "LastPrice")>
+    <InlineData("OPT", "TCH420.00L6", "LastPrice")>
     <InlineData("FF", "[CME]NQZ6R", "LastPrice")>
     Public Sub MonitorCode_AddsTheCodeWithItsPrices_AndRemovesIt(ByVal product As String, ByVal code As String, ByVal priceItem As String)
         LoggedIn()
@@ -146,10 +146,13 @@ Public Class DdeCommandTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub TradeStock_RepliesTheOrderNumber_AndAddsItToStkIn()
+    ' A Shenzhen code that is not monitored takes its last price and lot size from the broker.
+    <Theory>
+    <InlineData("C10001", "00005", 400, "50", "")>
+    <InlineData("C10002", "000001.SZ", 100, "11.2", "~:~SettleCur=CNY")>
+    Public Sub TradeStock_RepliesTheOrderNumber_AndAddsItToStkIn(ByVal accode As String, ByVal code As String, ByVal qty As Integer, ByVal price As String, ByVal more As String)
         LoggedIn()
-        Dim no As String = Trade("C10001", "00005", "B", 400, "50")
+        Dim no As String = Trade(accode, code, "B", qty, price, more)
         Assert.EndsWith(D & no & D, D & DdeValue("STK_IN", "InputNumber"))
     End Sub
 

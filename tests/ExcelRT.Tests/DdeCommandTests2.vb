@@ -171,16 +171,18 @@ Public Class DdeCommandTests2
         Assert.StartsWith("COMMAND_FAIL~:~REDUCE_ORDER_FAIL~:~", Run("WITHDRAWFFUTURES~:~OrderNo=" & no))
     End Sub
 
+    ' A recovered order as its live FF_CB row shows it.
     <Fact>
-    Public Sub RecoverAllFFuturesOrders_PushesTheOrders_ThenFinished()
+    Public Sub RecoverAllFFuturesOrders_PushesTheOrdersAsTheirLiveRows_ThenFinished()
         Dim no As String = OrderNo(Run("TRADEFFUTURES~:~Accode=F880001~:~Code=ZBH7~:~Side=A~:~Qty=2~:~Price=200"))
+        Dim live = Pushed("FF_CB", "CB", "|", Function(f) f("ONo") = no)
         Dim before As Integer = DdeHistory("Trade").ValuesOf("FFUTURES_ORDER_CB").Count
         Assert.Equal("COMMAND_SUCCESS", Run("RECOVERALLFFUTURESORDERS"))
         Dim rows As List(Of String) = DdeHistory("Trade").ValuesOf("FFUTURES_ORDER_CB").Skip(before).ToList()
         Assert.Equal("FINISHED", rows.Last())
         Dim r = rows.Select(Function(v) Fields(v, D)).Single(Function(f) f.ContainsKey("OrderNo") AndAlso f("OrderNo") = no)
-        Assert.Equal({"ZBH7", "OUTSTANDING", "0", "2", "200", "LIMIT_ORDER", "3", "2027"},
-                     {r("ContractCode"), r("Status"), r("BQty"), r("AQty"), r("Price"), r("OrderType"), r("Month"), r("Year")})
+        Assert.Equal({live("CtCode"), live("TrCode"), live("Status"), live("BQty"), live("AQty"), live("Price"), "LIMIT_ORDER", "3", "2027"},
+                     {r("ContractCode"), r("TradeCode"), r("Status"), r("BQty"), r("AQty"), r("Price"), r("OrderType"), r("Month"), r("Year")})
     End Sub
 #End Region
 
@@ -190,9 +192,9 @@ Public Class DdeCommandTests2
     <InlineData("close", "C")>
     Public Sub TradeStockOptions_OpenOrClose_IsOutstandingOnOptCB(ByVal openClose As String, ByVal shown As String)
         Dim price As String = UniquePrice(5)
-        Assert.Equal("COMMAND_SUCCESS~:~ORDER_SUBMITTED~:~ORDER_NO=SUBMIT_SUCCESS", Run("TRADESTOCKOPTIONS~:~Accode=O10001~:~Code=TCH400L6~:~Side=B~:~Qty=2~:~Price=" & price & "~:~OpenClose=" & openClose))
+        Assert.Equal("COMMAND_SUCCESS~:~ORDER_SUBMITTED~:~ORDER_NO=SUBMIT_SUCCESS", Run("TRADESTOCKOPTIONS~:~Accode=O10001~:~Code=TCH400.00L6~:~Side=B~:~Qty=2~:~Price=" & price & "~:~OpenClose=" & openClose))
         Dim row = Pushed("OPT_CB", "CB", "|", Function(r) r("Price") = price)
-        Assert.Equal({"O10001", "TCH400L6", "2", "0", shown, "OUTSTANDING", "USER01"},
+        Assert.Equal({"O10001", "TCH400.00L6", "2", "0", shown, "OUTSTANDING", "USER01"},
                      {row("AC"), row("CtCode"), row("BQty"), row("AQty"), row("OpCl"), row("Status"), row("InBy")})
     End Sub
 
@@ -200,7 +202,7 @@ Public Class DdeCommandTests2
     <Fact>
     Public Sub TradeStockOptions_ThroughTheMarket_IsFilledOnOptCB()
         Dim price As String = UniquePrice(1)
-        Assert.EndsWith("ORDER_NO=SUBMIT_SUCCESS", Run("TRADESTOCKOPTIONS~:~Accode=O10001~:~Code=TCH420L6~:~Side=A~:~Qty=1~:~Price=" & price & "~:~OpenClose=CLOSE"))
+        Assert.EndsWith("ORDER_NO=SUBMIT_SUCCESS", Run("TRADESTOCKOPTIONS~:~Accode=O10001~:~Code=TCH420.00L6~:~Side=A~:~Qty=1~:~Price=" & price & "~:~OpenClose=CLOSE"))
         Dim order = Pushed("OPT_CB", "CB", "|", Function(r) r("Price") = price AndAlso r("Status") = "FINISH")
         Dim fill = Pushed("OPT_CB", "CB", "|", Function(r) r("RefNo") = order("ONo") AndAlso r("ONo") <> order("ONo"))
         Assert.Equal({"DONE", "1", "C"}, {fill("Status"), fill("AQty"), fill("OpCl")})
@@ -211,7 +213,7 @@ Public Class DdeCommandTests2
     <Fact>
     Public Sub ReduceStockOptions_ReducesPartOfTheOrder()
         Dim price As String = UniquePrice(0.5)
-        Run("TRADESTOCKOPTIONS~:~Accode=O10001~:~Code=HKB65L6~:~Side=B~:~Qty=3~:~Price=" & price & "~:~OpenClose=OPEN")
+        Run("TRADESTOCKOPTIONS~:~Accode=O10001~:~Code=HKB65.00L6~:~Side=B~:~Qty=3~:~Price=" & price & "~:~OpenClose=OPEN")
         Dim no As String = Pushed("OPT_CB", "CB", "|", Function(r) r("Price") = price)("ONo")
         Assert.Equal("COMMAND_SUCCESS~:~ORDER_RECUCED~:~OrderNo=" & no & "~:~Qty=1", Run("REDUCESTOCKOPTIONS~:~OrderNo=" & no & "~:~Qty=1"))
         Pushed("OPT_CB", "CB", "|", Function(r) r("RefNo") = no AndAlso r("Status") = "WITHDRAW" AndAlso r("BQty") = "1")
@@ -221,7 +223,7 @@ Public Class DdeCommandTests2
     <Fact>
     Public Sub RecoverAllStockOptionsOrders_PushesTheOrders_ThenFinished()
         Dim price As String = UniquePrice(20)
-        Run("TRADESTOCKOPTIONS~:~Accode=O10001~:~Code=HEX330X6~:~Side=A~:~Qty=4~:~Price=" & price & "~:~OpenClose=CLOSE")
+        Run("TRADESTOCKOPTIONS~:~Accode=O10001~:~Code=HEX330.00X6~:~Side=A~:~Qty=4~:~Price=" & price & "~:~OpenClose=CLOSE")
         ' The order feed's row of the new order first: one the feed books while the recovery runs is
         ' already in the fresh order book, and the recovery leaves it out.
         Pushed("OPT_CB", "CB", "|", Function(f) f("Price") = price)
@@ -230,18 +232,18 @@ Public Class DdeCommandTests2
         Dim rows As List(Of String) = DdeHistory("Trade").ValuesOf("STOCKOPTIONS_ORDER_CB").Skip(before).ToList()
         Assert.Equal("FINISHED", rows.Last())
         Dim r = rows.Select(Function(v) Fields(v, "|")).Single(Function(f) f.ContainsKey("Price") AndAlso f("Price") = price)
-        Assert.Equal({"O10001", "HEX330X6", "0", "4", "C", "OUTSTANDING"}, {r("AC"), r("CtCode"), r("BQty"), r("AQty"), r("OpCl"), r("Status")})
+        Assert.Equal({"O10001", "HEX330.00X6", "0", "4", "C", "OUTSTANDING"}, {r("AC"), r("CtCode"), r("BQty"), r("AQty"), r("OpCl"), r("Status")})
     End Sub
 
     ' At most one request a code in seven seconds; other codes are not held back; the service's
     ' refusal is SUBMIT_ERROR.
     <Fact>
     Public Sub QuoteRequestStockOptions_OncePerCodeInSevenSeconds()
-        Assert.Equal("COMMAND_SUCCESS", Run("QUOTEREQUESTSTOCKOPTIONS~:~Code=TCH380X6"))
-        Assert.StartsWith("COMMAND_FAIL~:~OVERUSE~:~", Run("QUOTEREQUESTSTOCKOPTIONS~:~Code=TCH380X6"))
-        Assert.Equal("COMMAND_SUCCESS", Run("QUOTEREQUESTSTOCKOPTIONS~:~Code=HEX330X6"))
-        CType(quoteReqList("TCH380X6"), clsOptQuoteReq).LReqTime = Now.AddSeconds(-8)
-        Assert.Equal("COMMAND_SUCCESS", Run("QUOTEREQUESTSTOCKOPTIONS~:~Code=TCH380X6"))
+        Assert.Equal("COMMAND_SUCCESS", Run("QUOTEREQUESTSTOCKOPTIONS~:~Code=TCH380.00X6"))
+        Assert.StartsWith("COMMAND_FAIL~:~OVERUSE~:~", Run("QUOTEREQUESTSTOCKOPTIONS~:~Code=TCH380.00X6"))
+        Assert.Equal("COMMAND_SUCCESS", Run("QUOTEREQUESTSTOCKOPTIONS~:~Code=HEX330.00X6"))
+        CType(quoteReqList("TCH380.00X6"), clsOptQuoteReq).LReqTime = Now.AddSeconds(-8)
+        Assert.Equal("COMMAND_SUCCESS", Run("QUOTEREQUESTSTOCKOPTIONS~:~Code=TCH380.00X6"))
         Assert.StartsWith("COMMAND_FAIL~:~SUBMIT_ERROR~:~", Run("QUOTEREQUESTSTOCKOPTIONS~:~Code=ZZZ99L6"))
     End Sub
 #End Region
@@ -262,7 +264,7 @@ Public Class DdeCommandTests2
     <Fact>
     Public Sub StockOptionsGetPositionByAcct_ComputesTheProfitAndLoss()
         Dim rows = RowsOf("Positions", "StkOpt", "STOCKOPTIONSGETPOSITIONBYACCT~:~Accode=O10001").Select(Function(v) Fields(v, D)).ToList()
-        Dim r = rows.Single(Function(x) x("Code") = "TCH400L6")
+        Dim r = rows.Single(Function(x) x("Code") = "TCH400.00L6")
         Dim n = Function(k As String) Double.Parse(r(k), Globalization.CultureInfo.InvariantCulture)
         Assert.True(n("Bid") >= 5 AndAlso n("AvgBid") > 0, String.Join(" ", r))
         Dim price As Double = If(n("LPrice") = 0, n("SPrice"), n("LPrice"))
@@ -395,8 +397,8 @@ Public Class DdeCommandTests2
         Try
             For Each command As String In {"TRADETORRITO~:~Accode=880001~:~Code=HSIZ6~:~Side=B~:~Qty=1~:~Price=20000", "REDUCETORRITO~:~OrderNo=1~:~Qty=1",
                                            "RECOVERALLTORRITOORDERS", "TRADEFFUTURES~:~Accode=F880001~:~Code=ESZ6~:~Side=B~:~Qty=1~:~Price=6000",
-                                           "WITHDRAWFFUTURES~:~OrderNo=1", "RECOVERALLFFUTURESORDERS", "TRADESTOCKOPTIONS~:~Accode=O10001~:~Code=TCH400L6~:~Side=B~:~Qty=1~:~Price=5~:~OpenClose=OPEN",
-                                           "REDUCESTOCKOPTIONS~:~OrderNo=1~:~Qty=1", "RECOVERALLSTOCKOPTIONSORDERS", "QUOTEREQUESTSTOCKOPTIONS~:~Code=TCH400L6",
+                                           "WITHDRAWFFUTURES~:~OrderNo=1", "RECOVERALLFFUTURESORDERS", "TRADESTOCKOPTIONS~:~Accode=O10001~:~Code=TCH400.00L6~:~Side=B~:~Qty=1~:~Price=5~:~OpenClose=OPEN",
+                                           "REDUCESTOCKOPTIONS~:~OrderNo=1~:~Qty=1", "RECOVERALLSTOCKOPTIONSORDERS", "QUOTEREQUESTSTOCKOPTIONS~:~Code=TCH400.00L6",
                                            "STOCKGETPOSITIONBYACCT~:~Accode=C10001", "STOCKOPTIONSGETPOSITIONBYACCT~:~Accode=O10001", "TORRITOGETPOSITIONBYACCT~:~Accode=880001",
                                            "FFUTURESGETPOSITIONBYACCT~:~Accode=F880001", "STOCKGETBALANCEBYACCT~:~Accode=C10001", "TORRITOGETBALANCEBYACCT~:~Accode=880001",
                                            "FFUTURESGETBALANCEBYACCT~:~Accode=F880001", "STOCKOPTIONSGETBALANCEBYACCT~:~Accode=O10001", "GETMINUTEHISTTORRITO~:~Code=HSIZ6~:~Type=INTRADAY"}
@@ -432,11 +434,11 @@ Public Class DdeCommandTests2
     End Sub
 
     <Theory>
-    <InlineData("Code=TCH999L6~:~Side=B~:~Qty=1~:~Price=5~:~OpenClose=OPEN", "CODE_NOT_FOUND")>
-    <InlineData("Code=TCH400L6~:~Side=B~:~Qty=1~:~Price=5.005~:~OpenClose=OPEN", "INVALID_PRICE")>
-    <InlineData("Code=TCH400L6~:~Side=B~:~Qty=31~:~Price=5~:~OpenClose=OPEN", "QTY_GREATER_THAN_MAX_DEFAULT_QTY")>
-    <InlineData("Code=TCH400L6~:~Side=B~:~Qty=1~:~Price=5~:~OpenClose=HOLD", "INVALID_OPENCLOSE")>
-    <InlineData("Code=TCH400L6~:~Side=B~:~Qty=1~:~Price=5", "INVALID_PARAM")>
+    <InlineData("Code=TCH999.00L6~:~Side=B~:~Qty=1~:~Price=5~:~OpenClose=OPEN", "CODE_NOT_FOUND")>
+    <InlineData("Code=TCH400.00L6~:~Side=B~:~Qty=1~:~Price=5.005~:~OpenClose=OPEN", "INVALID_PRICE")>
+    <InlineData("Code=TCH400.00L6~:~Side=B~:~Qty=31~:~Price=5~:~OpenClose=OPEN", "QTY_GREATER_THAN_MAX_DEFAULT_QTY")>
+    <InlineData("Code=TCH400.00L6~:~Side=B~:~Qty=1~:~Price=5~:~OpenClose=HOLD", "INVALID_OPENCLOSE")>
+    <InlineData("Code=TCH400.00L6~:~Side=B~:~Qty=1~:~Price=5", "INVALID_PARAM")>
     Public Sub TradeStockOptions_InvalidOrder_IsRefused(ByVal order As String, ByVal reason As String)
         Assert.StartsWith("COMMAND_FAIL~:~" & reason & "~:~", Run("TRADESTOCKOPTIONS~:~Accode=O10001~:~" & order))
     End Sub

@@ -119,7 +119,7 @@ Public Class MonitorTests
     <InlineData(Stock, "00005", "Nominal", True)>
     <InlineData(Stock, "000001.SZ", "Nominal", False)>
     <InlineData(Local, "MHIZ6", "LastPrice", False)>
-    <InlineData(Options, "HKB65L6", "LastPrice", True)>
+    <InlineData(Options, "HKB65.00L6", "LastPrice", True)>
     <InlineData(Foreign, "NQZ6", "LastPrice", True)>
     Public Sub TypedCode_IsMonitored_ItsPricesMoveOnItsTopic_AndRemoveReleasesIt(ByVal tabName As String, ByVal code As String, ByVal priceItem As String, ByVal byEnter As Boolean)
         MainWindow()
@@ -146,7 +146,7 @@ Public Class MonitorTests
     <Theory>
     <InlineData(Stock, "99998")>
     <InlineData(Local, "HSIQ9")>
-    <InlineData(Options, "TCH999L9")>
+    <InlineData(Options, "TCH999.00L9")>
     <InlineData(Foreign, "ZZZ9")>
     Public Sub CodeNotTradable_IsAddedOnlyWhenTheUserAgrees(ByVal tabName As String, ByVal code As String)
         MainWindow()
@@ -190,7 +190,7 @@ Public Class MonitorTests
     <Theory>
     <InlineData(Stock, "00388")>
     <InlineData(Local, "MCHZ6")>
-    <InlineData(Options, "HEX330X6")>
+    <InlineData(Options, "HEX330.00X6")>
     <InlineData(Foreign, "GCG7")>
     Public Sub CodePastTheUsersLimit_IsRefused(ByVal tabName As String, ByVal code As String)
         MainWindow()
@@ -221,8 +221,8 @@ Public Class MonitorTests
     <Theory>
     <InlineData(Local, "HSI26000L6", Local, "HSIZ6", "Please subscribe HSIZ6", 1)>
     <InlineData(Local, "HSI25000X6", Local, "HSIZ6", "Please subscribe HSIZ6", -1)>
-    <InlineData(Options, "TCH400L6", Stock, "00700", "Please subscribe Stock code 00700", 1)>
-    <InlineData(Options, "TCH380X6", Stock, "00700", "Please subscribe Stock code 00700", -1)>
+    <InlineData(Options, "TCH400.00L6", Stock, "00700", "Please subscribe Stock code 00700", 1)>
+    <InlineData(Options, "TCH380.00X6", Stock, "00700", "Please subscribe Stock code 00700", -1)>
     Public Sub OptionGreeks_AreComputedFromItsPrices_OnceItsUnderlyingIsMonitored(ByVal tabName As String, ByVal code As String, ByVal underlyingTab As String, ByVal underlying As String, ByVal notMonitored As String, ByVal deltaSign As Integer)
         MainWindow()
         Remove(underlyingTab, underlying)
@@ -242,12 +242,42 @@ Public Class MonitorTests
         End Try
     End Sub
 
+    ' A tick of the underlying alone recomputes the greeks of its monitored options: on the option's
+    ' topic, delta and gamma change with no change of the option's own bid or ask just before.
+    <Fact>
+    Public Sub StockOptionGreeks_FollowATickOfTheUnderlying()
+        MainWindow()
+        Const code As String = "TCH400.00L6"
+        Remove(Stock, "00700")
+        Remove(Options, code)
+        Try
+            Add(Options, code)
+            Add(Stock, "00700")
+            Dim kept As DdeRecord = DdeHistory(code)
+            Assert.True(WaitFor(Function()
+                                    Dim seen As List(Of KeyValuePair(Of String, String)) = kept.Sequence()
+                                    Dim last As String() = Nothing
+                                    For i As Integer = 1 To seen.Count - 3
+                                        If seen(i).Key <> "Volatility" OrElse seen(i + 1).Key <> "RiskDelta" OrElse seen(i + 2).Key <> "Gamma" Then Continue For
+                                        Dim greeks As String() = {seen(i + 1).Value, seen(i + 2).Value}
+                                        If last IsNot Nothing AndAlso IsNumeric(greeks(0)) AndAlso greeks(0) <> last(0) AndAlso greeks(1) <> last(1) AndAlso
+                                            seen(i - 1).Key <> "B1Price" AndAlso seen(i - 1).Key <> "A1Price" Then Return True
+                                        last = greeks
+                                    Next
+                                    Return False
+                                End Function, 20), "the greeks of " & code & " do not follow 00700")
+        Finally
+            Remove(Options, code)
+            Remove(Stock, "00700")
+        End Try
+    End Sub
+
     ' --- search dialogs ---
 
     <Theory>
     <InlineData(Stock, "00700")>
     <InlineData(Local, "HSI26000L6")>
-    <InlineData(Options, "TCH420L6")>
+    <InlineData(Options, "TCH420.00L6")>
     <InlineData(Foreign, "NQZ6")>
     Public Sub SearchButton_OpensItsDialog_AndTheChosenContractGoesIntoTheCodeBox(ByVal tabName As String, ByVal code As String)
         MainWindow()
@@ -353,14 +383,14 @@ Public Class MonitorTests
     Public Sub OpenList_ChecksAndLimitsItsCodes_AndMonitorsThemInsteadOfTheOldOnes()
         MainWindow()
         Add(Stock, "00005")
-        Dim file As String = TempList("defineListStock=99999~:~00941~:~00388", "defineListStockOptions=HKB65L6", "defineListLocatorriTo=HSI_INDEX~:~XXXX9~:~MHIZ6", "defineListForeignFutures=NQZ6~:~GCG7")
+        Dim file As String = TempList("defineListStock=99999~:~00941~:~00388", "defineListStockOptions=HKB65.00L6", "defineListLocatorriTo=HSI_INDEX~:~XXXX9~:~MHIZ6", "defineListForeignFutures=NQZ6~:~GCG7")
         Dim limit As Integer = maxStock
         Try
             maxStock = 1
             Dim asked As Integer = MessageCount()
             Assert.Equal("Success", OnUI(Function() fMain.openList(file)))
             Assert.Equal("Only 1 items in each list is allowed to add", MessagesSince(asked))
-            Assert.Equal({"00941", "HKB65L6", "HSI_INDEX,MHIZ6", "NQZ6,GCG7"}, Lists())
+            Assert.Equal({"00941", "HKB65.00L6", "HSI_INDEX,MHIZ6", "NQZ6,GCG7"}, Lists())
             Assert.Equal({"00941"}, OnUI(Function() Listed(Stock).Items.Cast(Of String).ToArray()))
             Assert.Equal(file, CurrOpenFile)
             Assert.Null(DdeValue("00005", "Nominal")) ' the old list is released
@@ -377,7 +407,7 @@ Public Class MonitorTests
     <InlineData("defineListStock", "Open file corrupted.")>
     Public Sub OpenList_OfAMissingOrCorruptedFile_KeepsTheLists(ByVal content As String, ByVal result As String)
         MainWindow()
-        Dim file As String = If(content Is Nothing, TempList(), TempList("defineListStockOptions=HKB65L6", content))
+        Dim file As String = If(content Is Nothing, TempList(), TempList("defineListStockOptions=HKB65.00L6", content))
         Try
             Dim before As String() = Lists()
             Assert.Equal(result, OnUI(Function() fMain.openList(file)))
@@ -481,16 +511,16 @@ Public Class MonitorTests
         Assert.True(WaitFor(Function() fMessage.Visible))
         ' Written last thing before the lists are read: other test runs share bin/CONFIG.
         Directory.CreateDirectory(Path.GetDirectoryName(file))
-        IO.File.WriteAllLines(file, {"defineListStock=00388~:~99999", "defineListStockOptions=HEX330X6", "defineListLocatorriTo=MCHZ6", "defineListForeignFutures=GCG7"})
+        IO.File.WriteAllLines(file, {"defineListStock=00388~:~99999", "defineListStockOptions=HEX330.00X6", "defineListLocatorriTo=MCHZ6", "defineListForeignFutures=GCG7"})
         Click(fMessage, "btnConfirm")
         Assert.True(WaitFor(Function() fMain.Visible AndAlso Not fInitialize.Visible, 60))
 
-        Assert.Equal({"00388", "HEX330X6", "MCHZ6", "GCG7"}, Lists())
+        Assert.Equal({"00388", "HEX330.00X6", "MCHZ6", "GCG7"}, Lists())
         Assert.Equal({"00388"}, OnUI(Function() Listed(Stock).Items.Cast(Of String).ToArray()))
         Assert.True(WaitFor(Function() DdeValue("00388", "Nominal") IsNot Nothing AndAlso DdeValue("MCHZ6", "LastPrice") IsNot Nothing, 10))
         Add(Stock, "00941")
         Remove(Foreign, "GCG7")
         [Stop]()
-        Assert.Equal({"defineListStock=00388~:~00941", "defineListStockOptions=HEX330X6", "defineListLocatorriTo=MCHZ6", "defineListForeignFutures="}, IO.File.ReadAllLines(file))
+        Assert.Equal({"defineListStock=00388~:~00941", "defineListStockOptions=HEX330.00X6", "defineListLocatorriTo=MCHZ6", "defineListForeignFutures="}, IO.File.ReadAllLines(file))
     End Sub
 End Class

@@ -202,5 +202,12 @@ Public Module ProgramHarness
                 Return seen.Where(Function(kv) kv.Key = item).Select(Function(kv) kv.Value).ToList()
             End SyncLock
         End Function
+
+        ' Every item set with its value, oldest first.
+        Public Function Sequence() As List(Of KeyValuePair(Of String, String))
+            SyncLock seen
+                Return seen.ToList()
+            End SyncLock
+        End Function
     End Class
 End Module

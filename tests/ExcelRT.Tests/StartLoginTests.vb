@@ -318,7 +318,7 @@ Public Class StartLoginTests
         FreshProcessState()
         StartToMainWindow()
         Dim codes As New Dictionary(Of String, frmMain.ProductType) From {{"00005", frmMain.ProductType.STOCK}, {"HSIZ6", frmMain.ProductType.TORRITO},
-            {"TCH400L6", frmMain.ProductType.STOCKOPTIONS}, {CType(ForeignFuturesDefaultContract(1), clsSimpleFFuturesDefaultContract).contract, frmMain.ProductType.FFUTURES}}
+            {"TCH400.00L6", frmMain.ProductType.STOCKOPTIONS}, {CType(ForeignFuturesDefaultContract(1), clsSimpleFFuturesDefaultContract).contract, frmMain.ProductType.FFUTURES}}
         For Each code As KeyValuePair(Of String, frmMain.ProductType) In codes
             fMain.MonitorByCode(code.Key, code.Value)
         Next
