@@ -253,7 +253,7 @@ Public Class MonitorTests
         Try
             Add(Options, code)
             Add(Stock, "00700")
-            Dim kept As DdeRecord = DdeHistory(code)
+            Dim kept As DdeRecord = OnUI(Function() DdeHistory(code)) ' where the topic's values are set
             Assert.True(WaitFor(Function()
                                     Dim seen As List(Of KeyValuePair(Of String, String)) = kept.Sequence()
                                     Dim last As String() = Nothing
