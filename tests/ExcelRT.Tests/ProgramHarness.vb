@@ -176,7 +176,13 @@ Public Module ProgramHarness
         Dim kept As Reflection.FieldInfo = GetType(VBDDE.DDERM).GetField("values", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         Dim server As VBDDE.DDERM = CType(topics(topic), VBDDE.DDERM)
         SyncLock server
-            If TypeOf kept.GetValue(server) IsNot DdeRecord Then kept.SetValue(server, New DdeRecord(CType(kept.GetValue(server), Hashtable)))
+            ' The table is copied under its own lock, which the program's updates of it take.
+            Dim table As Hashtable = CType(kept.GetValue(server), Hashtable)
+            If TypeOf table IsNot DdeRecord Then
+                SyncLock table
+                    kept.SetValue(server, New DdeRecord(table))
+                End SyncLock
+            End If
             Return CType(kept.GetValue(server), DdeRecord)
         End SyncLock
     End Function
@@ -205,6 +211,13 @@ Public Module ProgramHarness
         Public Function ValuesOf(ByVal item As String) As List(Of String)
             SyncLock seen
                 Return seen.Where(Function(kv) kv.Key = item).Select(Function(kv) kv.Value).ToList()
+            End SyncLock
+        End Function
+
+        ' Every item set with its value, oldest first.
+        Public Function Sequence() As List(Of KeyValuePair(Of String, String))
+            SyncLock seen
+                Return seen.ToList()
             End SyncLock
         End Function
     End Class
