@@ -123,7 +123,6 @@ Partial Public Class frmMain
         Try
             If isSaved = False Then
                 If Msgbox(Me, objLangMgr.GetString("lsaveConfirmation"), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = DialogResult.Yes Then
-                    tmrRefresh.Dispose()
                 Else
                     Exit Sub
                 End If

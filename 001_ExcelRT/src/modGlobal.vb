@@ -270,13 +270,14 @@ Module modGlobal
 
     Private reconWebService As Boolean = False
 
-    ' Every minute after login: asks the web service for a heartbeat; when it fails, the web service
-    ' is shown disconnected and connected again through iniWebService.
+    ' Every minute after login: asks the web service for a heartbeat; while it fails, the web service
+    ' is shown disconnected; once it answers again, it is set up and shown connected through iniWebService.
     Private Sub tmrHeartbeat_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles tmrHeartbeat.Elapsed
         If reconWebService Then Exit Sub
         reconWebService = True
         Try
             DDESws.GetHeartBeat()
+            If Not isWSConnected Then iniWebService()
         Catch ex As Exception
             writeError("tmrHeartbeat_Elapsed() " + ex.Message, False)
             If isWSConnected AndAlso Not IsNothing(fMain) Then
@@ -286,7 +287,6 @@ Module modGlobal
                     Call cDCr2dde.StatusCallBack(Nothing, "System", "W_Status", "disconnected")
                 End If
             End If
-            iniWebService()
         Finally
             reconWebService = False
         End Try
@@ -609,6 +609,7 @@ Module modGlobal
                     defineListForeignFutures = New ArrayList
 
                 End If
+                fMin.Opacity = fMinTransparent / 100
 
                 Dim runningProcess() As Diagnostics.Process
                 Dim tProcess As Diagnostics.Process
@@ -648,7 +649,7 @@ Module modGlobal
                             Dim plist() As Diagnostics.Process
                             plist = Diagnostics.Process.GetProcesses()
                             For Each tprocessOne In plist
-                                If tprocessOne.MainModule.ModuleName.ToUpper = "LAUNCHER.EXE" Then
+                                If tprocessOne.MainModule.ModuleName.ToUpper = "EXCELRT_LAUNCHER.EXE" Then
                                     tprocessOne.WaitForExit()
                                     Exit For
                                 End If

@@ -3,28 +3,28 @@ Imports Microsoft.Win32
 Module modProcess
 
     Private Sub createRegistryKey()
-        Dim subKey As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Northwind Trading")
+        Dim subKey As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Example Brokerage")
         If IsNothing(subKey) Then
             ' key not found - create key 
-            Registry.LocalMachine.CreateSubKey("Software\Northwind Trading")
+            Registry.LocalMachine.CreateSubKey("Software\Example Brokerage")
         End If
 
-        subKey = Registry.LocalMachine.OpenSubKey("Software\Northwind Trading\Excel RealTime")
+        subKey = Registry.LocalMachine.OpenSubKey("Software\Example Brokerage\Excel RealTime")
         If IsNothing(subKey) Then
             ' key not found - create key 
-            Registry.LocalMachine.CreateSubKey("Software\Northwind Trading\Excel RealTime")
+            Registry.LocalMachine.CreateSubKey("Software\Example Brokerage\Excel RealTime")
         End If
     End Sub
 
     Public Sub writeProcessIDToRegistry(ByVal key As String, ByVal id As Int32)
         ' Ensures the key exists so the writable open below finds it.
         createRegistryKey()
-        Dim subKey As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Northwind Trading\Excel RealTime", True)
+        Dim subKey As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Example Brokerage\Excel RealTime", True)
         subKey.SetValue(key, id)
     End Sub
     Public Function getProcessIDFromRegistry(ByVal key As String) As Int32
         Dim iID As Int32
-        Dim subKey As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Northwind Trading\Excel RealTime", False)
+        Dim subKey As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Example Brokerage\Excel RealTime", False)
         ' A missing value name yields Nothing, which converts to 0.
         iID = subKey.GetValue(key)
         Return iID

@@ -3,7 +3,7 @@ Imports System.Net
 Module modUpdate
     Public Function isUpdateRequired() As Boolean
         Try
-            Dim objLauncher = FileVersionInfo.GetVersionInfo(Application.StartupPath + "\Launcher.exe")
+            Dim objLauncher = FileVersionInfo.GetVersionInfo(Application.StartupPath + "\ExcelRT_Launcher.exe")
             Dim dataFromServer As String = DDESws.GetLatestInfo("LAUNCHER")
             Dim store() As String = Split(dataFromServer, modConst.DELIMITER)
             Dim appVersion As String = store(0)

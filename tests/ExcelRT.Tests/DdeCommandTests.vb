@@ -231,6 +231,20 @@ Public Class DdeCommandTests
         End Try
     End Sub
 
+    ' File > New answered Yes leaves the refresh timer, which hands on the held-back updates, running.
+    <Fact>
+    Public Sub UpdatesArrivingDuringARecovery_ArriveAfterIt_AlsoAfterANewList()
+        LoggedIn()
+        isSaved = False
+        Answer = DialogResult.Yes
+        Try
+            OnUI(Sub() fMain.mnuNewList.PerformClick())
+        Finally
+            Answer = DialogResult.None
+        End Try
+        UpdatesArrivingDuringARecovery_ArriveAfterIt()
+    End Sub
+
     ' ---- rules and error paths
 
     <Theory>

@@ -434,7 +434,6 @@ Public Class MonitorTests
     End Sub
 
     ' File > New asks first when the list is unsaved; Yes empties every list and releases its codes.
-    ' Yes also disposes the refresh timer, so the session is ended afterwards.
     <Theory>
     <InlineData(DialogResult.No)>
     <InlineData(DialogResult.Yes)>
@@ -464,7 +463,6 @@ Public Class MonitorTests
             Answer = DialogResult.None
             Remove(Stock, "00941")
             Remove(Local, "MHIZ6")
-            If reply = DialogResult.Yes Then [Stop]()
         End Try
     End Sub
 

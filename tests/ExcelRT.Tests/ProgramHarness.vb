@@ -147,7 +147,7 @@ Public Module ProgramHarness
         End SyncLock
     End Function
 
-    Private Sub AnswerMessageBoxes(ByVal sender As Object, ByVal e As EventArgs)
+    Public Sub AnswerMessageBoxes(ByVal sender As Object, ByVal e As EventArgs)
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
             If f.GetType().Name <> "MessageBoxForm" OrElse Not f.Visible Then Continue For
             Dim text As Reflection.FieldInfo = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)

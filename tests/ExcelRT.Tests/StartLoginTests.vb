@@ -121,14 +121,10 @@ Public Class StartLoginTests
 
     <Fact>
     Public Sub NewerLauncher_TakesTheCriticalUpdatePath_AndEndsBeforeLogin()
-        ' The program looks for the launcher as Launcher.exe beside it.
-        Dim launcher As String = Path.Combine(Application.StartupPath, "Launcher.exe")
-        Dim placed As Boolean = Not IO.File.Exists(launcher)
-        If placed Then IO.File.Copy(Path.Combine(Application.StartupPath, "ExcelRT_Launcher.exe"), launcher)
         Dim cwd As String = Environment.CurrentDirectory
         Dim work As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
         Try
-            WithData("updates.txt", Function(t) Regex.Replace(t, "(?m)^LAUNCHER\|.*$", "LAUNCHER|" & Version("Launcher.exe", 1) & "|UpdateNote.txt"),
+            WithData("updates.txt", Function(t) Regex.Replace(t, "(?m)^LAUNCHER\|.*$", "LAUNCHER|" & Version("ExcelRT_Launcher.exe", 1) & "|UpdateNote.txt"),
                 Sub()
                     Environment.CurrentDirectory = work ' the update lands in the current folder
                     Dim mark As Integer = OutputOf(Broker).Length
@@ -138,7 +134,6 @@ Public Class StartLoginTests
                 End Sub)
         Finally
             Environment.CurrentDirectory = cwd
-            If placed Then IO.File.Delete(launcher)
         End Try
     End Sub
 
@@ -261,6 +256,18 @@ Public Class StartLoginTests
         Assert.False(fMessage.Visible)
     End Sub
 
+    <Fact>
+    Public Sub SavedTransparency_IsAppliedToTheMinimiseWindowAtStart()
+        UseBroker()
+        [Stop]()
+        WriteConfig("SETTING.CFG", "fMinTransparent=80" & vbCrLf)
+        fMinTransparent = 60 ' as a new process starts
+        Start("-O", "SATS", "USER01")
+        Assert.True(DisclaimerShown(), MessagesSeen())
+        Assert.Equal(0.8, OnUI(Function() fMin.Opacity), 2)
+        [Stop]()
+    End Sub
+
     <Theory>
     <InlineData("USER01", "tpStock tpStockOptions tpFuturesOptions tpForeignFutures")>
     <InlineData("DEALER01", "tpStock tpFuturesOptions tpForeignFutures")>
@@ -359,11 +366,16 @@ Public Class StartLoginTests
             Dim system As DdeRecord = DdeHistory("System")
             own.Dispose()
             Assert.True(WaitFor(Function() Status(feeds) = Expect("disconnected", feeds), 10), Status(feeds))
-            ' The heartbeat fails: the web service is shown disconnected and set up again.
-            Assert.True(WaitFor(Function() DDESws IsNot service, 5))
+            ' The heartbeat fails: the web service is shown disconnected as long as it fails.
+            Assert.True(WaitFor(Function() Status("W") = Expect("disconnected", "W"), 5), Status("W"))
+            Threading.Thread.Sleep(3 * tmrHeartbeat.Interval)
+            Assert.Equal(Expect("disconnected", "W"), Status("W"))
+            ' The broker back: the next heartbeat sets the web service up again and shows it connected.
+            own = New BrokerFixture(own.WebPort, own.FeedPort, own.DataDir)
+            Assert.True(WaitFor(Function() Status("W") = Expect("connected", "W"), 5), Status("W"))
+            Assert.Equal({"disconnected", "connected"}, system.ValuesOf("W_Status"))
+            Assert.NotSame(service, DDESws)
             Assert.Equal(SOAPAddress("DDES"), DDESws.Url)
-            Assert.Equal({"disconnected", "connected"}, system.ValuesOf("W_Status").Take(2))
-            Assert.Equal(Expect("connected", "W"), Status("W"))
         Finally
             tmrHeartbeat.Interval = 60000
             own.Dispose()
