@@ -223,7 +223,7 @@ Public Class DdeCommandTests
         Try
             Dim no As String = Trade("C10001", "00005", "B", 400, "50")
             Thread.Sleep(1000)
-            Assert.False(DdeValue("STK_CB", "CB").StartsWith("ONo=" & no & "|"))
+            Assert.False(If(DdeValue("STK_CB", "CB"), "").StartsWith("ONo=" & no & "|"))
             Assert.Equal("COMMAND_SUCCESS", Run("RECOVERALLSTOCKORDERS"))
             Callback("STK_CB", no, "Qty=400", "Status=OUTSTANDING")
         Finally
