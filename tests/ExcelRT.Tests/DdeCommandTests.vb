@@ -226,12 +226,26 @@ Public Class DdeCommandTests
         Try
             Dim no As String = Trade("C10001", "00005", "B", 400, "50")
             Thread.Sleep(1000)
-            Assert.False(DdeValue("STK_CB", "CB").StartsWith("ONo=" & no & "|"))
+            Assert.False(If(DdeValue("STK_CB", "CB"), "").StartsWith("ONo=" & no & "|"))
             Assert.Equal("COMMAND_SUCCESS", Run("RECOVERALLSTOCKORDERS"))
             Callback("STK_CB", no, "Qty=400", "Status=OUTSTANDING")
         Finally
             fMain.updateSTKBlocked = False
         End Try
+    End Sub
+
+    ' File > New answered Yes leaves the refresh timer, which hands on the held-back updates, running.
+    <Fact>
+    Public Sub UpdatesArrivingDuringARecovery_ArriveAfterIt_AlsoAfterANewList()
+        LoggedIn()
+        isSaved = False
+        Answer = DialogResult.Yes
+        Try
+            OnUI(Sub() fMain.mnuNewList.PerformClick())
+        Finally
+            Answer = DialogResult.None
+        End Try
+        UpdatesArrivingDuringARecovery_ArriveAfterIt()
     End Sub
 
     ' ---- rules and error paths
