@@ -8,6 +8,9 @@ if ! command -v mono >/dev/null || ! command -v xvfb-run >/dev/null || ! command
   apt-get update -qq
   DEBIAN_FRONTEND=noninteractive apt-get install -y -qq mono-complete xvfb openbox xcompmgr fonts-wqy-zenhei >/dev/null
 fi
+# The whole run shares one X display: an X server started and stopped for each class can still be
+# going down when the next class's starts, and that class then finds no display.
+[ -n "${EXCELRT_TEST_XVFB:-}" ] || EXCELRT_TEST_XVFB=1 exec xvfb-run -a -s "-screen 0 1280x1024x24" "$0" "$@"
 dotnet build ExcelRT.slnx -nologo -v:q
 # The xunit console runner sits beside the programs, so Application.StartupPath is their folder.
 cp -n "$HOME"/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/* bin/
@@ -15,12 +18,12 @@ mkdir -p "$HOME/.mono/registry/CurrentUser/console"   # Windows always has HKCU\
 export MONO_IOMAP=all
 cd bin
 set +e
-# Each test class runs in a runner of its own: a fresh program state, broker stand-in and X display.
+# Each test class runs in a runner of its own: a fresh program state and broker stand-in.
 classes=$(grep -l -E "<(Fact|Theory)" ../tests/ExcelRT.Tests/*.vb | xargs grep -h -o -E "^Public Class [A-Za-z0-9_]+" | awk '{print $3}')
 passed=0; failed=0; skipped=0; rc=0
 : > ../tests/test-output.txt
 for c in $classes; do
-  timeout 900 xvfb-run -a -s "-screen 0 1280x1024x24" mono xunit.console.exe ExcelRT.Tests.dll -noshadow -parallel none \
+  timeout 900 mono xunit.console.exe ExcelRT.Tests.dll -noshadow -parallel none \
     -class "ExcelRT.Tests.$c" > ../tests/test-output-class.txt 2>&1
   code=$?
   cat ../tests/test-output-class.txt >> ../tests/test-output.txt
