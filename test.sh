@@ -27,7 +27,7 @@ for c in $classes; do
     -class "ExcelRT.Tests.$c" > ../tests/test-output-class.txt 2>&1
   code=$?
   cat ../tests/test-output-class.txt >> ../tests/test-output.txt
-  grep -E "\[FAIL\]|^\s+(Assert|System)\.|Total:" ../tests/test-output-class.txt | head -40
+  grep -E "\[FAIL\]|^\s+(-+ )?(Assert|System)\.|Total:" ../tests/test-output-class.txt | head -40
   line=$(grep -E "Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+" ../tests/test-output-class.txt | tail -1)
   if [ -z "$line" ]; then echo "$c: the test runner ended without a summary"; failed=$((failed + 1)); rc=1; continue; fi
   total=$(sed -E 's/.*Total: ([0-9]+).*/\1/' <<<"$line"); errors=$(sed -E 's/.*Errors: ([0-9]+).*/\1/' <<<"$line")
