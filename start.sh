@@ -23,7 +23,7 @@ serve() { curl -s -o /dev/null "$EXCELRT_GUIDANCE" || { mono "${server[@]}" & sl
 # launcher starts its job on activation).
 if [ -z "${DISPLAY:-}" ]; then
   export DISPLAY=:42
-  if [ ! -e /tmp/.X11-unix/X42 ]; then
+  if ! kill -0 "$(cat /tmp/.X42-lock 2>/dev/null)" 2>/dev/null; then   # no X server of an earlier start left
     Xvfb :42 -screen 0 1280x1024x24 >/dev/null 2>&1 & sleep 1
     openbox >/dev/null 2>&1 &
     xcompmgr >/dev/null 2>&1 &   # window opacity (the login form is invisible at opacity 0)
