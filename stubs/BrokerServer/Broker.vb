@@ -532,7 +532,7 @@ Public Class Broker
 #Region "Positions"
     Private Class Holding
         Public Code As String
-        Public Start, Bought, Sold As Long
+        Public Bought, Sold As Long
         Public BuyValue, SellValue As Double
         Public ReadOnly Property Net As Long
             Get
@@ -551,17 +551,16 @@ Public Class Broker
     ' price) plus what the account's orders have done.
     Private Function Holdings(ByVal product As String, ByVal acct As String) As List(Of Holding)
         Dim map As New Dictionary(Of String, Holding)(StringComparer.OrdinalIgnoreCase)
-        Dim add = Sub(code As String, qty As Long, price As Double, start As Boolean)
+        Dim add = Sub(code As String, qty As Long, price As Double)
                       If Not map.ContainsKey(code) Then map(code) = New Holding With {.Code = code}
                       Dim h As Holding = map(code)
-                      If start Then h.Start += qty
                       If qty > 0 Then h.Bought += qty : h.BuyValue += qty * price Else h.Sold -= qty : h.SellValue -= qty * price
                   End Sub
         For Each r As String() In data.Table("positions").Where(Function(x) x(0) = product AndAlso Same(x(1), acct))
-            add(r(2), CLng(BrokerData.Num(r(3))), BrokerData.Num(r(4)), True)
+            add(r(2), CLng(BrokerData.Num(r(3))), BrokerData.Num(r(4)))
         Next
         For Each o As Order In orders.Where(Function(x) x.Done > 0 AndAlso Same(x.Account, acct) AndAlso (x.Product = product OrElse (product = "SATS" AndAlso x.Product = "SATSCC")))
-            add(o.Code, If(o.Buy, o.Done, -o.Done), o.DonePrice, False)
+            add(o.Code, If(o.Buy, o.Done, -o.Done), o.DonePrice)
         Next
         Return map.Values.ToList()
     End Function
@@ -586,21 +585,24 @@ Public Class Broker
     End Function
 
     ' name, AE, balance, status, allowance, loan limit, uncleared cheque, cheque D/W, fund transfer,
-    ' then cash flow, margin and market value now (e) and at the start (i).
+    ' then cash flow, margin and market value excluding (e) and including (i) the outstanding orders,
+    ' these counted as if done at their price.
     Private Function StockAccountDetails(ByVal acct As String) As String
         Dim r As String() = Account("SATS", acct)
         If r Is Nothing Then Return ""
         Dim ratio As Double = BrokerData.Num(data.Setting("stockmargin", "0.5"))
-        Dim eCash, eValue, iValue As Double
+        Dim eCash, eValue, iCash, iValue As Double
         For Each h As Holding In Holdings("SATS", acct)
-            Dim last As Double = LastPrice("SATS", h.Code)
-            eValue += h.Net * last
-            iValue += h.Start * last
+            eValue += h.Net * LastPrice("SATS", h.Code)
         Next
-        For Each o As Order In orders.Where(Function(x) x.Done > 0 AndAlso x.Product.StartsWith("SATS") AndAlso Same(x.Account, acct))
+        For Each o As Order In orders.Where(Function(x) x.Product.StartsWith("SATS") AndAlso Same(x.Account, acct))
             eCash += If(o.Buy, -1, 1) * o.Done * o.DonePrice
+            iCash += If(o.Buy, -1, 1) * o.Outstanding * o.Price
+            iValue += If(o.Buy, 1, -1) * o.Outstanding * LastPrice("SATS", o.Code)
         Next
-        Return String.Join(D, {r(3), r(4), r(6), r(5), r(7), "0", "0", "0", "0", N(eCash), N(Math.Abs(eValue) * ratio), N(eValue), "0", N(Math.Abs(iValue) * ratio), N(iValue)})
+        iCash += eCash
+        iValue += eValue
+        Return String.Join(D, {r(3), r(4), r(6), r(5), r(7), "0", "0", "0", "0", N(eCash), N(Math.Abs(eValue) * ratio), N(eValue), N(iCash), N(Math.Abs(iValue) * ratio), N(iValue)})
     End Function
 #End Region
 
@@ -708,12 +710,14 @@ Public Class Broker
             FFTime(o.DoneTime), FFTime(o.Entered), FFTime(o.WithdrawTime), FFStatus(o), o.Msg, o.InputBy, o.WithdrawnBy, ""}
     End Function
 
-    ' 22 fields of FFAllOrder, as RECOVERALLFFUTURESORDERS passes them on to UpdateFFTrade: the first
-    ' 21 fields of the FFADV feed with the account inserted at index 2.
+    ' 22 fields of FFAllOrder, as RECOVERALLFFUTURESORDERS passes them on to UpdateFFTrade: the FFADV
+    ' feed's fields with the account inserted at index 2 and the feed's message left out, so that
+    ' 18 is the status and 19-21 are input by, withdrawn by and the reference code.
     Private Function FFRecord(ByVal o As Order) As List(Of String)
         Dim r As List(Of String) = FFFeedFields(o)
         r.Insert(2, o.Account)
-        Return r.Take(22).ToList()
+        r.RemoveAt(19)
+        Return r
     End Function
 
     ' exchange, contract, year, month, bought, sold, net, average buy, average sell, last, P/L, -.

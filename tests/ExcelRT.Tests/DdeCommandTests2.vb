@@ -185,6 +185,9 @@ Public Class DdeCommandTests2
         Dim year As Integer = Today.Year - Today.Year Mod 10 + 7
         Assert.Equal({live("CtCode"), live("TrCode"), live("Status"), live("BQty"), live("AQty"), live("Price"), "LIMIT_ORDER", "3", CStr(If(Math.Abs(Today.Year - year) < 5, year, year + 10))},
                      {r("ContractCode"), r("TradeCode"), r("Status"), r("BQty"), r("AQty"), r("Price"), r("OrderType"), r("Month"), r("Year")})
+        ' The pushed row is cut at 254 characters before its input-by; the recovery log has the short row.
+        Dim logged = Fields(File.ReadAllLines(Path.Combine(Application.StartupPath, "Log", "RecoverFFOrderMsg.txt")).Last(Function(l) l.StartsWith("ONo=" & no & "|")), "|")
+        Assert.Equal({live("InBy"), live("WDBy")}, {logged("InBy"), logged("WDBy")})
     End Sub
 #End Region
 
@@ -319,6 +322,23 @@ Public Class DdeCommandTests2
         If item <> "Stk" Then Assert.Equal("FINISH" & D & HashOf(String.Concat(rows)), pushed.Last().Substring(0, 49))
         Assert.Equal(expected, DdeValue(detailTopic, field))
         Assert.Matches("^\d\d:\d\d:\d\d$", DdeValue(detailTopic, "UpdateTime"))
+    End Sub
+
+    ' The stock balance shown includes the outstanding orders: a fill takes its amount off the cash
+    ' flow, and so does an order left outstanding, at its price.
+    <Fact>
+    Public Sub StockGetBalanceByAcct_CashFlowCountsFillsAndOutstandingOrders()
+        DdeHistory("STK_CB")
+        Dim cashFlow = Function() As Double
+                           Assert.Equal("COMMAND_SUCCESS", Run("STOCKGETBALANCEBYACCT~:~Accode=C10001"))
+                           Return Val(DdeValue("StkBal", "CashFlow"))
+                       End Function
+        Dim before As Double = cashFlow()
+        Dim no As String = OrderNo(Run("TRADESTOCK~:~Accode=C10001~:~Code=00005~:~Side=B~:~Qty=400~:~Price=100"))
+        Dim fill As Double = 400 * Val(Pushed("STK_CB", "CB", "|", Function(r) r("ONo") = no AndAlso r("Status") = "DONE")("DnPrice"))
+        Assert.Equal(before - fill, cashFlow(), 6)
+        OrderNo(Run("TRADESTOCK~:~Accode=C10001~:~Code=00005~:~Side=B~:~Qty=400~:~Price=50"))
+        Assert.Equal(before - fill - 20000, cashFlow(), 6)
     End Sub
 
     ' Equity and the available balance of a stock options account are computed by the program.
