@@ -418,10 +418,10 @@ Public Class Broker
     End Function
 
     ' A fill or withdrawal of qty: stock orders go out whole with qty as this event's done or reduced
-    ' quantity, foreign futures orders whole again; local futures
-    ' and stock options orders get a message of its own, as their order books (clsFutOrders,
-    ' clsOptOrders) book it on the parent: its own number, status DN or WD, fields 6 and 7 the
-    ' quantity of this event, field 11 the parent's number.
+    ' quantity, foreign futures orders whole again; local futures and stock options orders get a
+    ' message of its own, as their order books (clsFutOrders, clsOptOrders) book it on the parent: its
+    ' own number, status DN or WD, fields 6 and 7 the quantity of this event, field 11 the parent's
+    ' number.
     Private Sub PublishEvent(ByVal o As Order, ByVal qty As Long)
         If o.Product.StartsWith("SATS") Then
             Publish(o, String.Join(D, StockFields(o, qty)))
@@ -596,9 +596,10 @@ Public Class Broker
             eValue += h.Net * LastPrice("SATS", h.Code)
         Next
         For Each o As Order In orders.Where(Function(x) x.Product.StartsWith("SATS") AndAlso Same(x.Account, acct))
-            eCash += If(o.Buy, -1, 1) * o.Done * o.DonePrice
-            iCash += If(o.Buy, -1, 1) * o.Outstanding * o.Price
-            iValue += If(o.Buy, 1, -1) * o.Outstanding * LastPrice("SATS", o.Code)
+            Dim sign As Integer = If(o.Buy, 1, -1) ' a buy adds shares and spends cash
+            eCash -= sign * o.Done * o.DonePrice
+            iCash -= sign * o.Outstanding * o.Price
+            iValue += sign * o.Outstanding * LastPrice("SATS", o.Code)
         Next
         iCash += eCash
         iValue += eValue

@@ -64,8 +64,8 @@ Public Class BrokerData
     Public Function Setting(ByVal key As String, Optional ByVal defaultValue As String = "") As String
         SyncLock tables
             If Changed("settings.txt") Then ReadSettings()
+            Return If(settings.ContainsKey(key), settings(key), defaultValue)
         End SyncLock
-        Return If(settings.ContainsKey(key), settings(key), defaultValue)
     End Function
 
     Public Shared Function Num(ByVal s As String) As Double

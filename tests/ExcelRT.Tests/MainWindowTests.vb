@@ -23,20 +23,18 @@ Public Class MainWindowTests
     Public Sub Language_FromTheMenuAndFromSettings_EveryOpenFormAndTabFollows()
         EnsureMainWindow()
         Dim before As String = langCode
+        Dim captions = Function() OnUI(Function() {fMain.mnuFile.Text, fMain.tpStock.Text, fMain.ctlStock.btnAdd.Text, fMain.cttorriToOptions.lblTitle.Text,
+                                                   fSetting.btnSave.Text, fClock.btnClose.Text, fLogin.lblUserID.Text})
         Try
             OnUI(Sub() fMain.mnuLangENG.PerformClick())
             Assert.Equal("en", langCode)
-            Assert.Equal({"&File", "Stocks", "Add", "Local Futures and Options (" & FATSUserID & ")", "Save", "Close", "User ID"},
-                         OnUI(Function() {fMain.mnuFile.Text, fMain.tpStock.Text, fMain.ctlStock.btnAdd.Text, fMain.cttorriToOptions.lblTitle.Text,
-                                          fSetting.btnSave.Text, fClock.btnClose.Text, fLogin.lblUserID.Text}))
+            Assert.Equal({"&File", "Stocks", "Add", "Local Futures and Options (" & FATSUserID & ")", "Save", "Close", "User ID"}, captions())
 
             Click(fMain, "btnSetting")
             Assert.True(WaitFor(Function() fSetting.Visible))
             OnUI(Sub() fSetting.radChs.PerformClick())
             Assert.Equal("zh-CHS", langCode)
-            Assert.Equal({"文件(&F)", "股票", "添加", "本地期货及期权 (" & FATSUserID & ")", "保存", "关闭", "用户编号"},
-                         OnUI(Function() {fMain.mnuFile.Text, fMain.tpStock.Text, fMain.ctlStock.btnAdd.Text, fMain.cttorriToOptions.lblTitle.Text,
-                                          fSetting.btnSave.Text, fClock.btnClose.Text, fLogin.lblUserID.Text}))
+            Assert.Equal({"文件(&F)", "股票", "添加", "本地期货及期权 (" & FATSUserID & ")", "保存", "关闭", "用户编号"}, captions())
             Click(fSetting, "btnCancel")
             Assert.False(OnUI(Function() fSetting.Visible))
         Finally
