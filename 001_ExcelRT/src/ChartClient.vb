@@ -1,6 +1,7 @@
 Public Class ChartClient
     Private pmpMgr As PChartPMPmgr
     Private msgCache As ArrayList
+    Private ReadOnly cacheLock As New Object
 
     Friend Sub New()
         pmpMgr = New PChartPMPmgr("APP_ID", "")
@@ -39,10 +40,12 @@ Public Class ChartClient
                     numOfDay -= 1
                     day = newDay
                     'need to add previous added data, as Query is non-blocking. 
-                    msgCache.AddRange(lastAddedData)
-                    ' Only records moved into lastAddedData are returned.
-                    lastAddedData = CType(msgCache.Clone, ArrayList)
-                    msgCache.Clear()
+                    SyncLock cacheLock
+                        msgCache.AddRange(lastAddedData)
+                        ' Only records moved into lastAddedData are returned.
+                        lastAddedData = CType(msgCache.Clone, ArrayList)
+                        msgCache.Clear()
+                    End SyncLock
                 End If
             End If
         End While
@@ -70,7 +73,9 @@ Public Class ChartClient
                     m.Minute = DateTime.Parse(CStr(d.Value))
             End Select
         Next
-        msgCache.Add(m)
+        SyncLock cacheLock
+            msgCache.Add(m)
+        End SyncLock
     End Sub
 
 
