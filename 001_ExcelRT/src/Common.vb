@@ -18,11 +18,11 @@ Public Class clsCompareContract : Implements IComparer
         ' Any exception raised below, such as Substring on a code shorter than five characters or
         ' an empty cell, falls back to a case-insensitive text comparison.
         Try
-            If s1.Length <= 5 Then
-                IIf(_desc, 1, -1)
+            If s1.Length <= 5 AndAlso s2.Length > 5 Then
+                Return IIf(_desc, 1, -1)
             End If
-            If s2.Length <= 5 Then
-                IIf(_desc, 1, -1)
+            If s2.Length <= 5 AndAlso s1.Length > 5 Then
+                Return IIf(_desc, -1, 1)
             End If
             Dim c As Integer = 0
             ' The middle part skips the first three and the last two characters; a 9-character
