@@ -18,6 +18,13 @@ Public Class clsDC2DDE
         Next
     End Sub
     Public Sub request(ByVal Topic As String, Optional ByVal Poke As Boolean = False)
+        If DDEform.ContainsKey(Topic) Then
+            Dim oldFrm As VBDDE.DDERM = DDEform(Topic)
+            RemoveHandler oldFrm.OnError, AddressOf RM_OnError
+            RemoveHandler oldFrm.RaiseMessage, AddressOf RM_RaiseMessage
+            RemoveHandler oldFrm.OnPoke, AddressOf RM_OnPoke
+            oldFrm.Close()
+        End If
         Dim frm As New VBDDE.DDERM(APP_NAME, Topic)
         AddHandler frm.OnError, AddressOf RM_OnError
         AddHandler frm.RaiseMessage, AddressOf RM_RaiseMessage
