@@ -255,7 +255,7 @@ Public Class clsDataCenter
         Dim unMonitorFidList As New ArrayList
         Dim PMPm As PMPmgr = GetPmpMgr(feeder)
 
-        For i As Integer = 0 To fids.Length
+        For i As Integer = 0 To fids.Length - 1
             If requesters(feeder)(key).ContainsKey(fids(i)) Then
                 If requesters(feeder)(key)(fids(i)).ContainsKey(iReq) Then
                     Dim count As Integer = CInt(requesters(feeder)(key)(fids(i))(iReq))
@@ -287,9 +287,16 @@ Public Class clsDataCenter
             Dim pmpTopicList As ArrayList
             pmpTopicObj = New PMPtopic
             pmpTopicList = New ArrayList
-            ' The topic is built from the feeder name as passed in, before the stock option alias
+            ' The topic is built the same way request builds it, before the stock option alias
             ' is substituted.
-            pmpTopicObj.topicName = feeder_WAN & key
+            Dim topicKey As String = key
+            If String.Equals(feeder_WAN, SEHKFeed) AndAlso Regex.IsMatch(key, "^(\d{6}|\d+\.SZ)$") Then
+                feeder_WAN = CCSEHKFeed
+            End If
+            If Regex.IsMatch(key, "^\d+\.SZ$") Then
+                topicKey = key.Substring(0, key.Length - 3)
+            End If
+            pmpTopicObj.topicName = feeder_WAN & topicKey
             pmpTopicObj.fidJson = FieldIdTools.CreateFidJSON(unMonitorFidList)
             pmpTopicList.Add(pmpTopicObj)
             PMPm.UnsubscribeList(pmpTopicList)
