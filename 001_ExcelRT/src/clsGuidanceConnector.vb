@@ -29,10 +29,12 @@ Public Class clsGuidanceConnector
             sr.ReadLine()
             ' These fields are shared across instances, so only the first connector to read a
             ' line records its address.
-            If Not addressIsSet Then
-                addressIsSet = True
-                successGuidanceAddress = address
-            End If
+            SyncLock GetType(clsGuidanceConnector)
+                If Not addressIsSet Then
+                    addressIsSet = True
+                    successGuidanceAddress = address
+                End If
+            End SyncLock
             wh.Set()
             sr.Close()
             sr = Nothing
