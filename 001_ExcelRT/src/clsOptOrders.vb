@@ -28,10 +28,10 @@ Public Class clsSATSAccounts
                 If (Not aeList.Contains(acct.AECode)) Then aeList.Add(acct.AECode)
             Next
         Else
-            ' With fewer than seven items nothing is loaded, and aeList is not assigned in this
-            ' branch.
+            ' With fewer than seven items nothing is loaded, and aeList starts empty.
             accounts = New Hashtable(10)
             acctKeys = New ArrayList(10)
+            aeList = New ArrayList(10)
         End If
     End Sub
     ''' <summary>
@@ -55,6 +55,7 @@ Public Class clsSATSAccounts
         Else
             accounts = New Hashtable(10)
             acctKeys = New ArrayList(10)
+            aeList = New ArrayList(10)
         End If
     End Sub
 
@@ -66,11 +67,13 @@ Public Class clsSATSAccounts
     End Function
 
     ''' <summary>
-    ''' Adds or replaces by ACCode without touching acctKeys. As a result, keys may omit accounts
-    ''' added here while count includes them.
+    ''' Adds or replaces by ACCode, and records a new code in acctKeys so that keys and count
+    ''' agree.
     ''' </summary>
     Public Function setAccount(ByVal account As clsSATSSimpleAccount) As Boolean
+        If Not acctKeys.Contains(account.ACCode) Then acctKeys.Add(account.ACCode)
         accounts(account.ACCode) = account
+        Return True
     End Function
 
     Public ReadOnly Property keys() As ICollection
@@ -329,13 +332,12 @@ Public Class clsOptOrders
 
             Case OSOG, PDOG
                 Try
-                    ' statusKey was read before this relabel. A pending entry moved below
-                    ' therefore keeps the code as received, while a new outList entry taken from
-                    ' tOrder carries OSOG.
+                    ' PDOG is relabelled OSOG here, so both a pending entry moved below and a new
+                    ' outList entry taken from tOrder carry OSOG.
                     If (tOrder.status2 = PDOG) Then tOrder.status2 = OSOG
                     If penList.ContainsKey(tOrder.order_no) Then
                         '20090720
-                        penList.Item(tOrder.order_no).status2 = statusKey
+                        penList.Item(tOrder.order_no).status2 = tOrder.status2
                         ' An order already in outList emits nothing here, but it is still removed
                         ' from penList.
                         If Not outList.ContainsKey(tOrder.order_no) Then
