@@ -2,6 +2,7 @@ Option Strict On
 Option Explicit On
 
 Imports System.Runtime.InteropServices
+Imports System.Collections.Generic
 
 
 ''' <summary>
@@ -28,6 +29,7 @@ Public Class clsSSClient
     ''' </summary>
     Private m_UpdateCallBack As UpdateCallBack
     Private m_StatusCallBack As StatusCallBack
+    Private m_StatusCallBacks As New Dictionary(Of Integer, StatusCallBack)
 
     ''' <summary>
     ''' A Declare without Ansi or Unicode marshals String arguments as ANSI.
@@ -74,9 +76,10 @@ Public Class clsSSClient
 
     Public Sub SLS2_SetStatusCallbackHandler(ByVal conId As Integer, _
                                              ByVal StatusHandler As StatusCallBack)
-        ' Only one status handler is kept for the whole class. Setting one for another connection
-        ' drops the reference to the earlier handler.
+        ' One status handler is kept per connection. Setting one for another connection keeps the
+        ' reference to the earlier handler.
         m_StatusCallBack = StatusHandler
+        m_StatusCallBacks(conId) = StatusHandler
         SetStatus(conId, StatusHandler)
     End Sub
 
