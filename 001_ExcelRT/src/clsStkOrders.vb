@@ -49,8 +49,8 @@ Public Class clsStkOrders
         If outstandingOrders.ContainsKey(ordNo) Then
             aOrder = CType(outstandingOrders.Item(ordNo), clsStkOrder)
             ' Weighted average taken before the total grows. For example, 100 done at 10.00 then
-            ' 200 at 10.30 gives (1000 + 2060) / 300 = 10.20. A zero combined quantity divides by
-            ' zero.
+            ' 200 at 10.30 gives (1000 + 2060) / 300 = 10.20. UpdateStatus calls it only with a
+            ' nonzero dnQty.
             aOrder.lastDnPrice = CStr(((CDec(aOrder.lastDnPrice) * aOrder.totalDnQty) + (CDec(dnPrice) * dnQty)) / (aOrder.totalDnQty + dnQty))
             aOrder.totalDnQty += dnQty
             Return True
@@ -139,7 +139,7 @@ Public Class clsStkOrders
                 ' A reduce update does not add to the done totals, even when dnQty is set.
                 If CInt(redQty) > 0 Then ' reduce case
                     UpdateTotReduceQty(ordNo, CInt(redQty))
-                Else
+                ElseIf CInt(dnQty) <> 0 Then
                     UpdateDoneQtyPrice(ordNo, CInt(dnQty), dnPrc) 'Trd Confirm only
                 End If
                 GetTotalQtyPrice(ordNo, dnQty, redQty, qty, dnPrc)
