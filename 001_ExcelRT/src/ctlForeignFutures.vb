@@ -17,7 +17,7 @@ Public Class ctlForeignFutures
     ''' quantities, then high, low, last, open, then month, year, time, then turnover and change.
     ''' Every FID listed here needs an entry in setFid2DDEMap.
     ''' </summary>
-    Private FFutFids(52) As String
+    Private FFutFids(FID_COUNT - 1) As String
     ''' <summary>
     ''' Maps a grid row index to a table of column index to item spec. Within a spec, "|" separates
     ''' cells in one sheet row and DELIMITER separates sheet rows; mapExcel and mapCalc expand it.
@@ -33,7 +33,7 @@ Public Class ctlForeignFutures
     ''' Reduced request list for markets set False in ffEnableMkList. It holds only name, code,
     ''' market, month and year, with no prices.
     ''' </summary>
-    Private FFutDisableMkFids(5) As String
+    Private FFutDisableMkFids(4) As String
 
     Public Sub New()
 
@@ -463,6 +463,7 @@ Public Class ctlForeignFutures
             Me.BeginInvoke(New _updateForeignFutures(AddressOf Me.updateForeignFutures), objArgs)
 
         Catch ex As Exception
+            writeError("ctlForeignFutures - updateCallback: " & ex.Message, False)
         End Try
     End Sub
 
@@ -919,7 +920,7 @@ Public Class ctlForeignFutures
             ' Restoring the same index hands the selection to the entry that moves up into it.
             Dim tmpIndex = lstContractColl.SelectedIndex
             Call removeItem(CStr(lstContractColl.SelectedItem))
-            lstContractColl.SelectedIndex = tmpIndex
+            lstContractColl.SelectedIndex = Math.Min(tmpIndex, lstContractColl.Items.Count - 1)
         Catch ex As Exception
             writeError("ctlForeignFutures - lstContractColl_KeyDown: " & ex.Message, False)
         End Try
@@ -929,7 +930,7 @@ Public Class ctlForeignFutures
         Try
             Dim tmpIndex = lstContractColl.SelectedIndex
             Call removeItem(CStr(lstContractColl.SelectedItem))
-            lstContractColl.SelectedIndex = tmpIndex
+            lstContractColl.SelectedIndex = Math.Min(tmpIndex, lstContractColl.Items.Count - 1)
 
             ExtendSession()
         Catch ex As Exception
@@ -1065,6 +1066,7 @@ Public Class ctlForeignFutures
         fFFContractSearch.Show()
         fFFContractSearch.TopMost = True
         fFFContractSearch.BringToFront()
+        RemoveHandler fFFContractSearch.CodeSelect, AddressOf fFFContractSearch_CodeSelect
         AddHandler fFFContractSearch.CodeSelect, AddressOf fFFContractSearch_CodeSelect
     End Sub
 
