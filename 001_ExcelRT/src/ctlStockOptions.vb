@@ -11,7 +11,7 @@ Public Class ctlStockOptions
     ''' The whole array is sent on every request, release and resubscribe. Each id also needs an
     ''' entry in setFid2DDEMap, or fid2DDE returns Nothing for its updates.
     ''' </summary>
-    Private SOFids(34) As String
+    Private SOFids(FID_COUNT - 1) As String
 
     ''' <summary>
     ''' Maps a row index to a Hashtable of column index to DDE names. It is read late-bound under
@@ -566,6 +566,7 @@ Public Class ctlStockOptions
             Me.BeginInvoke(New _updateStockOptions(AddressOf updateStockOptions), rtnar)
 
         Catch ex As Exception
+            writeError("ctlStockOptions - updateCallback: " & ex.Message, False)
         End Try
     End Sub
 
@@ -691,9 +692,8 @@ Public Class ctlStockOptions
         Try
             Dim i As Integer = lstContractColl.SelectedIndex
             removeItem(CStr(lstContractColl.SelectedItem))
-            ' Puts the selection back at the same position. If the last item was removed, the
-            ' index is past the end and the assignment throws into the catch.
-            lstContractColl.SelectedIndex = i
+            ' Puts the selection back at the same position, or on the new last item.
+            lstContractColl.SelectedIndex = Math.Min(i, lstContractColl.Items.Count - 1)
         Catch ex As Exception
             writeError("ctlStockOptions - lstContractColl_KeyDown: " & ex.Message, False)
         End Try
@@ -703,8 +703,7 @@ Public Class ctlStockOptions
         Try
             Dim i As Integer = lstContractColl.SelectedIndex
             removeItem(CStr(lstContractColl.SelectedItem))
-            ' Exceptions here, including from the index restore, are swallowed without logging.
-            lstContractColl.SelectedIndex = i
+            lstContractColl.SelectedIndex = Math.Min(i, lstContractColl.Items.Count - 1)
             ExtendSession()
         Catch ex As Exception
         End Try
@@ -797,6 +796,7 @@ Public Class ctlStockOptions
         fSOContractSearch.Show()
         fSOContractSearch.TopMost = True
         fSOContractSearch.BringToFront()
+        RemoveHandler fSOContractSearch.CodeSelect, AddressOf fSOContractSearch_CodeSelect
         AddHandler fSOContractSearch.CodeSelect, AddressOf fSOContractSearch_CodeSelect
     End Sub
 
