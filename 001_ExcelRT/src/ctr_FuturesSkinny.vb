@@ -305,7 +305,7 @@ Public Class clsFFuturesDefaultContract
         If IsNothing(data) Then
             Exit Sub
         End If
-        If UBound(data) = 0 Then
+        If UBound(data) = 0 AndAlso data(0) = "" Then
             Exit Sub
         End If
         For i As Integer = 0 To UBound(data)
