@@ -20,11 +20,11 @@ Public Class cttorriToOptions
     ''' </summary>
     Private Delegate Sub _updateFuturesOptions(ByVal feeder As String, ByVal key As String, ByVal fid As String, ByVal value As String)
 
-    Private Const FID_COUNT As Integer = 35
+    Private Const FID_COUNT As Integer = 34
     Private Const FID_MAIN_IDX_COUNT As Integer = 9
 
-    Private FutFids(FID_COUNT) As String
-    Private MainIdxFids(FID_MAIN_IDX_COUNT) As String
+    Private FutFids(FID_COUNT - 1) As String
+    Private MainIdxFids(FID_MAIN_IDX_COUNT - 1) As String
     ''' <summary>
     ''' fgdDDEName maps a grid row to a table of column to DDE item string. fid2DDE maps a feed fid
     ''' to a DDE item name.
@@ -222,7 +222,12 @@ Public Class cttorriToOptions
     Public Sub ResubscribeAllList(ByVal list As ArrayList)
         Try
             For Each item In list
-                cDCr.Resubscribe(Me, HKFEFeed, item, FutFids)
+                Select Case item
+                    Case "HSI_INDEX", "HHI_INDEX", "VHS_INDEX"
+                        cDCr.Resubscribe(Me, HKFEFeed, item, MainIdxFids)
+                    Case Else
+                        cDCr.Resubscribe(Me, HKFEFeed, item, FutFids)
+                End Select
             Next
         Catch ex As Exception
             writeError("cttorriToOptions - ResubscribeAllList: " + ex.Message, False)
@@ -337,11 +342,10 @@ Public Class cttorriToOptions
             End If
 
             Dim objPara() As Object = {feeder, key, fid, value}
-            ' BeginInvoke needs the control's handle; any exception here is dropped without
-            ' logging.
+            ' BeginInvoke needs the control's handle.
             Me.BeginInvoke(New _updateFuturesOptions(AddressOf updateFuturesOptions), objPara)
         Catch ex As Exception
-            ''nothing to do here
+            writeError("cttorriToOptions - updateCallback: " + ex.Message, False)
         End Try
 
     End Sub
@@ -787,7 +791,7 @@ Public Class cttorriToOptions
                 ' place.
                 Dim indexBack As Integer = lstContractColl.SelectedIndex
                 removeItem(lstContractColl.SelectedItem)
-                lstContractColl.SelectedIndex = indexBack
+                lstContractColl.SelectedIndex = Math.Min(indexBack, lstContractColl.Items.Count - 1)
             Catch ex As Exception
                 writeError("cttorriToOptions - lstContractColl_KeyDown: " + ex.Message, False)
             End Try
@@ -798,7 +802,7 @@ Public Class cttorriToOptions
         Try
             Dim indexBack As Integer = lstContractColl.SelectedIndex
             removeItem(lstContractColl.SelectedItem)
-            lstContractColl.SelectedIndex = indexBack
+            lstContractColl.SelectedIndex = Math.Min(indexBack, lstContractColl.Items.Count - 1)
 
             ExtendSession()
         Catch ex As Exception
@@ -846,9 +850,9 @@ Public Class cttorriToOptions
 
             ' The previous close is pushed once from cDCr.getRecord, since P3 is not among the
             ' requested fids. Index codes are published under MAINIndex.
-            If code = "HSI_INDEX" Then cDCr2dde.StatusCallBack(MAINIndex, "HSI_INDEX", fid2DDE.Item("P3"), cDCr.getRecord(Me, HKFEFeed, "HSI_INDEX", "P3"))
-            If code = "HHI_INDEX" Then cDCr2dde.StatusCallBack(MAINIndex, "HHI_INDEX", fid2DDE.Item("P3"), cDCr.getRecord(Me, HKFEFeed, "HHI_INDEX", "P3"))
-            If code = "VHS_INDEX" Then cDCr2dde.StatusCallBack(MAINIndex, "VHS_INDEX", fid2DDE.Item("P3"), cDCr.getRecord(Me, HKFEFeed, "VHS_INDEX", "P3"))
+            If code = "HSI_INDEX" Then cDCr2dde.StatusCallBack(MAINIndex, "HSI_INDEX", fid2DDE.Item("P3"), cDCr.getRecord(Me, MAINIndex, "HSI_INDEX", "P3"))
+            If code = "HHI_INDEX" Then cDCr2dde.StatusCallBack(MAINIndex, "HHI_INDEX", fid2DDE.Item("P3"), cDCr.getRecord(Me, MAINIndex, "HHI_INDEX", "P3"))
+            If code = "VHS_INDEX" Then cDCr2dde.StatusCallBack(MAINIndex, "VHS_INDEX", fid2DDE.Item("P3"), cDCr.getRecord(Me, MAINIndex, "VHS_INDEX", "P3"))
             If Not code = "HSI_INDEX" And Not code = "HHI_INDEX" And Not code = "VHS_INDEX" Then
                 cDCr2dde.StatusCallBack(HKFEFeed, code, fid2DDE.Item("P3"), cDCr.getRecord(Me, HKFEFeed, code, "P3"))
             End If
@@ -920,6 +924,7 @@ Public Class cttorriToOptions
         fLFContractSearch.Show()
         fLFContractSearch.TopMost = True
         fLFContractSearch.BringToFront()
+        RemoveHandler fLFContractSearch.CodeSelect, AddressOf fLFContractSearch_CodeSelect
         AddHandler fLFContractSearch.CodeSelect, AddressOf fLFContractSearch_CodeSelect
     End Sub
 
