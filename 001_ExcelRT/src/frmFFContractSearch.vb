@@ -208,10 +208,14 @@ Public Class frmFFContractSearch
             For idx = 0 To cutdown.Count - 1
                 Dim tempCode As String
                 tempCode = cutdown.Item(idx)
-                ' Takes the last two characters of the code: a month letter followed by a
-                ' one-digit year.
+                ' Reads the month letter (third from last for SIMEX, second from last otherwise),
+                ' then keeps the last two characters, ending with the one-digit year.
+                If selectedMkt = "SIMEX" Then
+                    cd = tempCode.Substring(tempCode.Length - 3, 1)
+                Else
+                    cd = tempCode.Substring(tempCode.Length - 2, 1)
+                End If
                 tempCode = tempCode.Substring(tempCode.Length - 2, 2)
-                cd = tempCode.Substring(0, 1)
                 mYr = Now.Year
                 ' Maps the single year digit into the current decade, rolling forward ten years if
                 ' that falls before the current year. With the current year ending in 4, digit 7
