@@ -12,6 +12,8 @@ Public Class frmInitialize
     Private Delegate Sub _ShowMainForm()
     Private Delegate Sub _getFromWS()
     Private Delegate Sub _increasingOpacity()
+    Private Delegate Sub _setStatus(ByVal text As String)
+    Private Delegate Sub _setOpacity(ByVal value As Double)
 
     Public Sub New()
         InitializeComponent()
@@ -20,13 +22,37 @@ Public Class frmInitialize
     Public Sub setText() Implements iSetText.setText
 
     End Sub
+
+    Private Sub setStatus(ByVal text As String)
+        If Me.InvokeRequired Then
+            Me.Invoke(New _setStatus(AddressOf setStatus), text)
+        Else
+            lblStatus.Text = text
+        End If
+    End Sub
+
+    Private Sub stepTask()
+        If Me.InvokeRequired Then
+            Me.Invoke(New MethodInvoker(AddressOf stepTask))
+        Else
+            pbTask.PerformStep()
+        End If
+    End Sub
+
+    Private Sub setOpacity(ByVal value As Double)
+        If Me.InvokeRequired Then
+            Me.Invoke(New _setOpacity(AddressOf setOpacity), value)
+        Else
+            Me.Opacity = value
+        End If
+    End Sub
     ''' <summary>
     ''' Runs on a pool thread. Ten steps of 0.1 every 100 ms fade the form in over about one second.
     ''' </summary>
     Private Sub increasingOpacity()
-        Me.Opacity = 0
+        setOpacity(0)
         For i As Integer = 0 To 9
-            Me.Opacity += 0.1
+            setOpacity((i + 1) * 0.1)
             Thread.Sleep(100)
         Next
     End Sub
@@ -37,7 +63,7 @@ Public Class frmInitialize
     Private Sub getFromWS()
         Dim tStr As String = ""
         'init
-        lblStatus.Text = "DDE: Get Permission..."
+        setStatus("DDE: Get Permission...")
         Try
             tStr = DDESws.GetPermission(userID)
             ' Split(Char) splits on one character, so each DELIMITER is first turned into Chr(4).
@@ -61,8 +87,8 @@ Public Class frmInitialize
         Catch ex As Exception
             writeError("DDE: Get Permission failed : " & "[" & tStr & "]", False)
         End Try
-        pbTask.PerformStep()
-        lblStatus.Text = "DDE: Get ATS Accounts Information..."
+        stepTask()
+        setStatus("DDE: Get ATS Accounts Information...")
         Try
             'user id & password to get the accounts id is not clear
             'just by passing an user id, not sure it is a correct account id.
@@ -166,8 +192,8 @@ Public Class frmInitialize
         Catch ex As Exception
             writeError("DDE: Get ATS Accounts Information failed : " & "[" & tStr & "]", False)
         End Try
-        pbTask.PerformStep()
-        lblStatus.Text = "SATS: Get Securities Info..."
+        stepTask()
+        setStatus("SATS: Get Securities Info...")
         Try
             tStr = DDESws.SATS_GetSctyInfo()
             tStr = tStr.Replace(DELIMITER, Chr(4))
@@ -188,8 +214,8 @@ Public Class frmInitialize
         Catch ex As Exception
             writeError("SATS: GetSctyInfo failed : " & "[" & tStr & "]", False)
         End Try
-        pbTask.PerformStep()
-        lblStatus.Text = "SATS: Get Securities Name..."
+        stepTask()
+        setStatus("SATS: Get Securities Name...")
         Try
             tStr = DDESws.SATS_GetChineseName()
             tStr = tStr.Replace(DELIMITER, Chr(4))
@@ -242,9 +268,9 @@ Public Class frmInitialize
             writeError("SATS: GetStockCCMarketLUT failed : " & "[" & tStr & "]", False)
         End Try
 
-        pbTask.PerformStep()
+        stepTask()
 
-        lblStatus.Text = "FATS: Get Local Futures Info..."
+        setStatus("FATS: Get Local Futures Info...")
 
         Try
             Dim tempStrArray() As String
@@ -284,8 +310,8 @@ Public Class frmInitialize
         Catch ex As Exception
             writeError("FATS: GetLocatorriToInfo failed : " & "[" & tStr & "]", False)
         End Try
-        pbTask.PerformStep()
-        lblStatus.Text = "FATS: Get Local Stock Futures Name..."
+        stepTask()
+        setStatus("FATS: Get Local Stock Futures Name...")
         Try
             futuresStockContractName = New Collection()
             Dim futuresStockName As String
@@ -309,8 +335,8 @@ Public Class frmInitialize
         Catch ex As Exception
             writeError("FATS: ContractInformation - initStockFutureName: " & ex.Message, False)
         End Try
-        pbTask.PerformStep()
-        lblStatus.Text = "FATS: Get Foregin Futures Contract Info..."
+        stepTask()
+        setStatus("FATS: Get Foregin Futures Contract Info...")
         Dim tempArray() As String
         Try
             'Get Foregin futures contract info.
@@ -321,8 +347,8 @@ Public Class frmInitialize
         Catch ex As Exception
             writeError("FATS: GetForeginFuturesInfo failed : " & "[" & tStr & "]", False)
         End Try
-        pbTask.PerformStep()
-        lblStatus.Text = "FATS: Get Foregin Futures Tradable Contract..."
+        stepTask()
+        setStatus("FATS: Get Foregin Futures Tradable Contract...")
         Try
             'Get Foregin futures traadable contract.
             tStr = DDESws.FFATS_FFGetTradableContract()
@@ -335,8 +361,8 @@ Public Class frmInitialize
         Catch ex As Exception
             writeError("FATS: GetForeginFuturesTradableContract failed : " & "[" & tStr & "]", False)
         End Try
-        pbTask.PerformStep()
-        lblStatus.Text = "FATS: Get Foregin Futures Default Contract..."
+        stepTask()
+        setStatus("FATS: Get Foregin Futures Default Contract...")
         Try
             'Get Foregin futures deflaut contract.
             tStr = DDESws.FFATS_FFGetDefaultContract()
@@ -346,8 +372,8 @@ Public Class frmInitialize
         Catch ex As Exception
             writeError("FATS: GetForeginFuturesDefaultContract failed : " & "[" & tStr & "]", False)
         End Try
-        pbTask.PerformStep()
-        lblStatus.Text = "OATS: Get Stock Options Info..."
+        stepTask()
+        setStatus("OATS: Get Stock Options Info...")
         Try
             tStr = DDESws.OATS_NewgetContracts()
             tStr = tStr.Replace(DELIMITER, Chr(4))
@@ -360,8 +386,8 @@ Public Class frmInitialize
         Catch ex As Exception
             writeError("OATS: GetStockOptionsInfo failed : " & "[" & tStr & "]", False)
         End Try
-        pbTask.PerformStep()
-        lblStatus.Text = "OATS: Get Stock Options Stock Name..."
+        stepTask()
+        setStatus("OATS: Get Stock Options Stock Name...")
         Try
             tStr = DDESws.OATS_NewGetStockInfo("A")
             tStr = tStr.Replace(DELIMITER, Chr(4))
@@ -370,8 +396,8 @@ Public Class frmInitialize
         Catch ex As Exception
             writeError("OATS: GetStockOptionsStockName failed : " & "[" & tStr & "]", False)
         End Try
-        pbTask.PerformStep()
-        lblStatus.Text = "SATS: Get User Accounts..."
+        stepTask()
+        setStatus("SATS: Get User Accounts...")
         Try
             If Not SATSUserID = "" Then
                 writeError("*) SATSuserType : " & SATSuserType.ToString(), False)
@@ -403,7 +429,7 @@ Public Class frmInitialize
         Catch ex As Exception
             writeError("SATS: GetAcct failed : " & "[" & tStr & "]", False)
         End Try
-        lblStatus.Text = "SATS: Get User Permissions..."
+        setStatus("SATS: Get User Permissions...")
         Try
             If Not SATSUserID = "" Then
                 tStr = DDESws.SATS_GetPermission(SATSUserID)
@@ -431,8 +457,8 @@ Public Class frmInitialize
         Catch ex As Exception
             writeError("SATS: GetPermission failed : " & "[" & tStr & "]", False)
         End Try
-        pbTask.PerformStep()
-        lblStatus.Text = "FATS: Get User Permissions..."
+        stepTask()
+        setStatus("FATS: Get User Permissions...")
         Try
             If Not FATSUserID = "" Then
                 If TORRITO_Test_Server = True Then
@@ -564,6 +590,7 @@ Public Class frmInitialize
                                 clsFutAccountInformation.accountsCollectionFF.Add(tempFFAccount, tempFFAccount.accountCodeFF)
                             Next
                         Catch ex As Exception
+                            writeError("FATS: FFGetAcct failed : " & "[" & tAcct & "]", False)
                         End Try
 
                         ' This must run after both collections are filled, because it links each
@@ -579,8 +606,8 @@ Public Class frmInitialize
         Catch ex As Exception
             writeError("FATS: GetPermission failed : " & "[" & tStr & "]", False)
         End Try
-        pbTask.PerformStep()
-        lblStatus.Text = "OATS: Get User Accounts..."
+        stepTask()
+        setStatus("OATS: Get User Accounts...")
         Try
             If Not OATSUserID = "" Then
                 OATSMaxContract = DDESws.OATS_GetMaxDContract(OATSUserID)
@@ -618,8 +645,8 @@ Public Class frmInitialize
         Catch ex As Exception
             writeError("OATS: GetPermission failed : " & "[" & tStr & "]", False)
         End Try
-        pbTask.PerformStep()
-        lblStatus.Text = "SATS: Get Broker Name..."
+        stepTask()
+        setStatus("SATS: Get Broker Name...")
         Try
             'init
             tStr = DDESws.SATS_GetBrokerName()
@@ -627,16 +654,16 @@ Public Class frmInitialize
         Catch ex As Exception
             writeError("SATS: GetBrokerName failed : " & "[" & tStr & "]", False)
         End Try
-        pbTask.PerformStep()
-        lblStatus.Text = "SATS: Get Warrant Issuer..."
+        stepTask()
+        setStatus("SATS: Get Warrant Issuer...")
         Try
             tStr = DDESws.SATS_GetWarrantIssuer()
             If tStr <> "" Then warrantIssuer.AddRange(Split(tStr, DELIMITER))
         Catch ex As Exception
             writeError("SATS: GetWarrantIssuer failed : " & "[" & tStr & "]", False)
         End Try
-        pbTask.PerformStep()
-        lblStatus.Text = "DDE: Get maximum contracts..."
+        stepTask()
+        setStatus("DDE: Get maximum contracts...")
         Try
             tStr = DDESws.GetMaxSymbol(userID)
             tStr = tStr.Replace(DELIMITER, Chr(4))
@@ -653,8 +680,8 @@ Public Class frmInitialize
         Catch ex As Exception
             writeError("DDE: Get maximum contracts failed : " & "[" & tStr & "]", False)
         End Try
-        pbTask.PerformStep()
-        lblStatus.Text = "DDES: Get and Assign PMP IP..."
+        stepTask()
+        setStatus("DDES: Get and Assign PMP IP...")
         Try
             STKADV = "\RealTime\STKADVNET\STKADV25\"
             If isTesting = True Then
@@ -787,8 +814,8 @@ Public Class frmInitialize
                 writeError("FATS: GetCMESubscription failed", False)
             End Try
         End If
-        pbTask.PerformStep()
-        lblStatus.Text = "Excel RealTime: Start Main Program..."
+        stepTask()
+        setStatus("Excel RealTime: Start Main Program...")
         Dim _sm As New _ShowMainForm(AddressOf ShowMainForm)
         ' BeginInvoke runs ShowMainForm on the form's own thread. EndInvoke blocks this worker
         ' until it has finished.
