@@ -560,15 +560,17 @@ Public Class frmLFContractSearch
                     Dim s As Integer
                     Dim m_now As Date
                     Dim m_nowYear As Integer
-                    ' No prefix test applies here: every contract passing the length or slash test
-                    ' adds its month.
-                    testString = str.Substring(str.Length - 2, 2)
-                    m_now = Now()
-                    m_nowYear = m_now.Year
-                    s = m_nowYear - m_nowYear Mod 10 + CInt(testString.Substring(1, 1))
-                    If s < m_nowYear Then s += 10
-                    If Not aList.Contains(CInt(s) & DELIMITER & Format(getFuturesContractMonthNumber(testString.Substring(0, 1)), "0#")) Then
-                        aList.Add(CInt(s) & DELIMITER & Format(getFuturesContractMonthNumber(testString.Substring(0, 1)), "0#"))
+                    ' Only contracts outside the index prefixes and GLD add their month, matching
+                    ' what filterFutures lists for this entry.
+                    If Not (str.StartsWith("HSI") Or str.StartsWith("MHI") Or str.StartsWith("HHI") Or str.StartsWith("MCH") Or str.StartsWith("GLD")) Then
+                        testString = str.Substring(str.Length - 2, 2)
+                        m_now = Now()
+                        m_nowYear = m_now.Year
+                        s = m_nowYear - m_nowYear Mod 10 + CInt(testString.Substring(1, 1))
+                        If s < m_nowYear Then s += 10
+                        If Not aList.Contains(CInt(s) & DELIMITER & Format(getFuturesContractMonthNumber(testString.Substring(0, 1)), "0#")) Then
+                            aList.Add(CInt(s) & DELIMITER & Format(getFuturesContractMonthNumber(testString.Substring(0, 1)), "0#"))
+                        End If
                     End If
                 End If
             End If
@@ -685,7 +687,7 @@ Public Class frmLFContractSearch
             Dim testNum As Integer = 2
             If InStr(contract, "/", CompareMethod.Text) > 0 Then
                 index = InStr(contract, "/", CompareMethod.Text)
-                monthNum = getFuturesContractMonthNumber(Mid(contract, Len(index), 1))
+                monthNum = getFuturesContractMonthNumber(Mid(contract, index - 2, 1))
                 month = re.GetString(Format(monthNum, "0#"))
                 monthNum = getFuturesContractMonthNumber(Mid(contract, Len(contract) - 1, 1))
                 year = re.GetString(Format(monthNum, "0#"))
