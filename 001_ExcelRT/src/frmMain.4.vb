@@ -374,8 +374,8 @@ Partial Public Class frmMain
                     Case 52
                         typeOrder = "GTC_STOP_ORDER"
                 End Select
-                Dim nBQty As Long
-                Dim nAQty As Long
+                Dim nBQty As Long = 0
+                Dim nAQty As Long = 0
                 ' Open states report the quantity still unfilled. For example, 10 ordered with 4
                 ' partly filled gives 6. Closed states report the full order quantity. "RM" is not
                 ' handled here.
