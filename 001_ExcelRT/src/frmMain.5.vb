@@ -435,8 +435,8 @@ Partial Public Class frmMain
                         ' Element 0 of the reply is a leading value kept in ls_ExceptKey, followed
                         ' by key/flag pairs, so key i sits at 2*i+1 and its flag at 2*i+2. For
                         ' example, UBound 4 gives an upper bound of 4/2-1 = 1, which reads the
-                        ' pairs at 1,2 and 3,4. The bound is a Double that is rounded to Integer.
-                        For li = 0 To li_FFindex / 2 - 1
+                        ' pairs at 1,2 and 3,4. The bound uses integer division, so an unpaired last element is skipped.
+                        For li = 0 To li_FFindex \ 2 - 1
                             If lsa_FFkeyData(2 * li + 2) = "T" Then
                                 requestOPTKeys.Add(lsa_FFkeyData(2 * li + 1))
                             Else
@@ -461,7 +461,7 @@ Partial Public Class frmMain
                 li_index = UBound(lsa_keyData)
                 If li_index >= 2 Then
                     ls_ExceptKey = lsa_keyData(0)
-                    For li = 0 To li_index / 2 - 1
+                    For li = 0 To li_index \ 2 - 1
                         If lsa_keyData(2 * li + 2) = "T" Then
                             requestFUTKeys.Add(lsa_keyData(2 * li + 1))
                         Else
@@ -545,7 +545,7 @@ Partial Public Class frmMain
             tmrSysTime.Enabled = True
             ' "Ready" is sent only after every step above has succeeded. If loading throws, the
             ' System Status item keeps "Initializing".
-            cDCr2dde.StatusCallBack(Nothing, "System", "Status", DateTime.Now.ToString("dd-MMM-yyyy HH\:mm\:ss", DateTimeFormatInfo.InvariantInfo) & "~:~Ready")
+            If Not IsNothing(cDCr2dde) Then cDCr2dde.StatusCallBack(Nothing, "System", "Status", DateTime.Now.ToString("dd-MMM-yyyy HH\:mm\:ss", DateTimeFormatInfo.InvariantInfo) & "~:~Ready")
         Catch ex As Exception
             ' On any load failure all product tabs are removed. The Finally block makes sure the
             ' error is still logged and shown even if a removal throws.
