@@ -24,8 +24,12 @@ Partial Public Class frmMain
 
 #End Region
 
+    ' Set by saveList when the last save did not complete.
+    Private saveListFailed As Boolean
+
     ' related function : newList, openList, saveList, mnuSaveAsList_Click ,mnuSaveList_Click
     Public Sub saveList(ByVal Filename As String)
+        saveListFailed = False
         ' Writes four lines in a fixed order: stock, stock options, local futures, foreign
         ' futures. Each line is "name=" followed by the items joined by modConst.DELIMITER. Two
         ' items A and B give "defineListStock=A" & DELIMITER & "B". An empty list still writes its
@@ -86,6 +90,7 @@ Partial Public Class frmMain
                 isSaved = True
             End If
         Catch ex As Exception
+            saveListFailed = True
             Msgbox(Nothing, "Save file Error.", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
             writeError("frmMain - saveList: " & ex.Message, False)
         End Try
@@ -406,10 +411,14 @@ Partial Public Class frmMain
         ' message shows only the part after the last backslash, so "C:\lists\a.dat" shows "a.dat".
         If CurrOpenFile <> "" Then ' open form default 'DEFINE.DAT'
             saveList(CurrOpenFile)
-            Msgbox(Me, "File: " & CurrOpenFile.Split("\"c)(CurrOpenFile.Split("\"c).Length - 1) & " Saved Successful.", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
+            If Not saveListFailed Then
+                Msgbox(Me, "File: " & CurrOpenFile.Split("\"c)(CurrOpenFile.Split("\"c).Length - 1) & " Saved Successful.", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
+            End If
         Else
             saveList(Application.StartupPath & "\CONFIG\DEFINE.DAT")
-            Msgbox(Me, "Default File: DEFINE.DAT Saved Successful.", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
+            If Not saveListFailed Then
+                Msgbox(Me, "Default File: DEFINE.DAT Saved Successful.", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
+            End If
         End If
 
     End Sub
