@@ -129,6 +129,7 @@ Partial Public Class frmMain
                     StatusBarDrawRed(sf, sbdevent)
                 End If
         End Select
+        sf.Dispose()
 
         ' Set Status Bar Tooltip
         If isWSConnected Then
