@@ -45,8 +45,10 @@ Public Class frmSOContractSearch
             ' Setting the index fires cboCommodity_SelectedIndexChanged, which builds the expiry
             ' list and fills the grid. cboType has been cleared here, so its index is -1, no
             ' filter branch matches and the grid stays empty until cboType gets its index below.
-            cboCommodity.SelectedIndex = 0
-            setCboOptions()
+            If cboCommodity.Items.Count > 0 Then
+                cboCommodity.SelectedIndex = 0
+                setCboOptions()
+            End If
 
             cboType.Items.Clear()
             cboType.Items.Add(resFile.GetString("all"))
@@ -95,8 +97,10 @@ Public Class frmSOContractSearch
 
         ' Same as in setText: the grid stays empty until cboType's index is set at the end, which
         ' fires the real fill.
-        cboCommodity.SelectedIndex = 0
-        setCboOptions()
+        If cboCommodity.Items.Count > 0 Then
+            cboCommodity.SelectedIndex = 0
+            setCboOptions()
+        End If
 
         cboType.Items.Clear()
         cboType.Items.Add(resFile.GetString("all"))
