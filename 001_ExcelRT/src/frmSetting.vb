@@ -22,8 +22,9 @@ Public Class frmSetting
                 Me.Owner.BringToFront()
             End If
             ' Cancelling the close keeps this instance alive so it can be shown again. Closing
-            ' only hides it and brings the owner back to the front.
+            ' hides it, brings the owner back to the front and reloads the stored values.
             e.Cancel = True
+            frmSetting_Load(Me, System.EventArgs.Empty)
 
         Catch ex As System.Exception
 
