@@ -66,7 +66,7 @@ Partial Module modDDECmdProceed
                 ' Each position is 12 comma-separated fields, and fields 9 and 10 of a group are
                 ' not used. With two positions, 24 fields give an upper bound of 23 and (23 - 11)
                 ' / 12 = 1, so count runs 0 to 1.
-                For count = 0 To (SOPriceUB - 11) / 12
+                For count = 0 To Int((SOPriceUB - 11) / 12)
                     'marked for improvement
                     cDCr2dde.StatusCallBack("Report", "StkOptPos", "Code" & Line, price(12 * count))
                     cDCr2dde.StatusCallBack("Report", "StkOptPos", "Bid" & Line, price(12 * count + 1))
@@ -133,7 +133,7 @@ Partial Module modDDECmdProceed
 
             ' Rows from Line up to 49 are set to "0" so rows from an earlier, longer answer do not
             ' stay on the sheet.
-            If Line < 49 Then
+            If Line <= 49 Then
                 For noLine = Line To 49
                     cDCr2dde.StatusCallBack("Report", "StkOptPos", "Code" & noLine, "0")
                     cDCr2dde.StatusCallBack("Report", "StkOptPos", "Bid" & noLine, "0")
@@ -217,7 +217,7 @@ Partial Module modDDECmdProceed
             Line = 0
 
             If result <> "" Then
-                For count = 0 To (SOPriceUB - 7) / 8
+                For count = 0 To Int((SOPriceUB - 7) / 8)
                     cDCr2dde.StatusCallBack("Report", "FutPos", "Code" & Line, price(8 * count))
                     cDCr2dde.StatusCallBack("Report", "FutPos", "Bid" & Line, price(8 * count + 1))
                     cDCr2dde.StatusCallBack("Report", "FutPos", "Ask" & Line, price(8 * count + 2))
@@ -250,7 +250,7 @@ Partial Module modDDECmdProceed
                 Next
             End If
 
-            If Line < 49 Then
+            If Line <= 49 Then
                 For noLine = Line To 49
                     cDCr2dde.StatusCallBack("Report", "FutPos", "Code" & noLine, "0")
                     cDCr2dde.StatusCallBack("Report", "FutPos", "Bid" & noLine, "0")
