@@ -78,9 +78,9 @@ Partial Module modDDECmdProceed
                 If sCode <> "" Then
                     ' Each position takes 12 fields and only the first 11 are published. UBound is
                     ' the field count minus one, so 24 fields give UBound 23, (23 - 11) / 12 = 1,
-                    ' and j runs 0 to 1 for two positions. CInt rounds, so a count that is not a
-                    ' multiple of 12 still rounds to a whole record count.
-                    For j = 0 To CInt((lNumFuturesPos - 11) / 12)
+                    ' and j runs 0 to 1 for two positions. Only records whose eleven published
+                    ' fields are all present are read.
+                    For j = 0 To Int((lNumFuturesPos - 10) / 12)
                         cDCr2dde.StatusCallBack("Report", "FFPos", "Exch" & idx, sCodeSplit(12 * j))
                         cDCr2dde.StatusCallBack("Report", "FFPos", "Cont" & idx, sCodeSplit(12 * j + 1))
                         cDCr2dde.StatusCallBack("Report", "FFPos", "Yr" & idx, sCodeSplit(12 * j + 2))
@@ -124,7 +124,7 @@ Partial Module modDDECmdProceed
 
                 ' Slots idx to 49 are reset to "0" so rows from an earlier, longer result do not
                 ' stay visible after positions close.
-                If idx < 49 Then
+                If idx < 50 Then
                     For k = idx To 49
                         cDCr2dde.StatusCallBack("Report", "FFPos", "Exch" & k, "0")
                         cDCr2dde.StatusCallBack("Report", "FFPos", "Cont" & k, "0")
