@@ -165,13 +165,13 @@ Partial Module modDDECmdProceed
 
                         ' Only records whose field 23 equals this client's brokerID are applied.
                         If brokerID = OrdBrokerID Then
-                            If TranQty <= 0 Then Return
+                            If TranQty <= 0 Then Continue For
 
                             ' Users other than USER_SUPER only receive records for accounts known
                             ' to SATScAct or entered under their own user ID.
                             If SATSuserType <> USER_SUPER AndAlso _
                             IsNothing(SATScAct.getAccount(Acct)) AndAlso _
-                            UserID <> SATSUserID Then Return
+                            UserID <> SATSUserID Then Continue For
 
                             Dim tempStr As String = ""
                             stockOrders.UpdateStatus(TranQty, OrdSide, TranActNo, BlockedQty, OrdQty, tempStr, TranPrice, ExtStatus, OrdStatus, Popup)
@@ -316,11 +316,11 @@ Partial Module modDDECmdProceed
                         ccassCode = RecordFieldsCC(30)
 
                         ' Unlike the first pass, no broker ID check is made before these filters.
-                        If TranQty <= 0 Then Return
+                        If TranQty <= 0 Then Continue For
 
                         If SATSuserType <> USER_SUPER AndAlso _
                         IsNothing(SATScAct.getAccount(Acct)) AndAlso _
-                        UserID <> SATSUserID Then Return
+                        UserID <> SATSUserID Then Continue For
 
                         Dim tempStr As String = ""
 
@@ -336,6 +336,7 @@ Partial Module modDDECmdProceed
 
             Catch ex As Exception
                 writeError("REcoverStkOrder (CC) failed : [" + ex.Message + "]", False)
+                fMain.updateSTKBlocked = False
             End Try
         End If
     End Sub
