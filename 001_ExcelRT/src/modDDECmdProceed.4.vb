@@ -113,7 +113,7 @@ Partial Module modDDECmdProceed
             clsFutOrders.setDuplicateOrder(UCase(accountCode), raw_contract_code, buysellFlag, orderprice, quantity, 0)
             'End Backup order feature
         Catch ex As Exception
-            Return "SUBMIT_ERROR"
+            Return 0
         End Try
     End Function
 
@@ -331,7 +331,7 @@ Partial Module modDDECmdProceed
                 ' the original value.
                 If ret_msg = "STATUS_OK" Then
                     Response(hWnd, item, CStr(cmdID) & DELIMITER & "COMMAND_SUCCESS" & DELIMITER & _
-                    "ORDER_RECUCED" & DELIMITER & "OrderNo=" & orderNo & DELIMITER & "Qty=" & qty)
+                    "ORDER_RECUCED" & DELIMITER & "OrderNo=" & orderNo & DELIMITER & "Qty=" & CStr(CLng(qty)))
                 Else
                     Response(hWnd, item, CStr(cmdID) & DELIMITER & "COMMAND_FAIL" & DELIMITER & _
                     ret_msg & DELIMITER & value)
@@ -429,7 +429,7 @@ Partial Module modDDECmdProceed
                 ' reason was.
                 If cancelOptionsOrderRet Then
                     Response(hWnd, item, CStr(cmdID) & DELIMITER & "COMMAND_SUCCESS" & DELIMITER & _
-                    "ORDER_RECUCED" & DELIMITER & "OrderNo=" & orderNo & DELIMITER & "Qty=" & qty)
+                    "ORDER_RECUCED" & DELIMITER & "OrderNo=" & orderNo & DELIMITER & "Qty=" & CStr(CInt(qty)))
 
                 Else
 
