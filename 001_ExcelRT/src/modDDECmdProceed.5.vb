@@ -205,7 +205,7 @@ Partial Module modDDECmdProceed
                 ' Any result other than STATUS_OK gives the generic MODIFY_FAIL, and the service's
                 ' text is dropped.
                 If result = "STATUS_OK" Then
-                    Response(hWnd, item, cmdID & DELIMITER & "COMMAND_SUCCESS" & DELIMITER & "ORDER_MODIFIED" & DELIMITER & "OrderNo=" & OrderNo & DELIMITER & "Qty=" & Qty & DELIMITER & "Price=" & Price)
+                    Response(hWnd, item, cmdID & DELIMITER & "COMMAND_SUCCESS" & DELIMITER & "ORDER_MODIFIED" & DELIMITER & "OrderNo=" & OrderNo & DELIMITER & "Qty=" & CStr(CLng(Qty)) & DELIMITER & "Price=" & Price)
                 Else
                     Response(hWnd, item, cmdID & DELIMITER & "COMMAND_FAIL" & DELIMITER & "MODIFY_FAIL" & DELIMITER & value)
                 End If
