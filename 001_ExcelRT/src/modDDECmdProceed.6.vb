@@ -64,8 +64,7 @@ Partial Module modDDECmdProceed
         Try
             cnt = 0
             j = 0
-            ' updateSTKBlocked is cleared only on the normal finish path. Any Exit Sub inside the
-            ' loop, or an exception caught below, leaves it set.
+            ' updateSTKBlocked is cleared on the normal finish path and in the Catch below.
             fMain.updateSTKBlocked = True
             stockOrders = New clsStkOrders
             Do
@@ -122,10 +121,12 @@ Partial Module modDDECmdProceed
                         hour = timeStr(0)
                         ' This converts to a 24-hour clock. For example, "3:12:45" with PM or 下午
                         ' becomes "15:12:45", and "9:05:00" with AM becomes "09:05:00". 12 PM is
-                        ' left as 12.
+                        ' left as 12, and 12 AM becomes 00.
                         If (tmpStr2 = "PM" OrElse tmpStr2 = "下午") AndAlso hour <> 12 Then
                             hour = hour + 12
                             tmpStr = hour & tmpStr.Substring(tmpStr.IndexOf(":"))
+                        ElseIf (tmpStr2 = "AM" OrElse tmpStr2 = "上午") AndAlso hour = 12 Then
+                            tmpStr = "00" & tmpStr.Substring(tmpStr.IndexOf(":"))
                         Else
                             If hour < 10 Then
                                 tmpStr = "0" & tmpStr
@@ -137,6 +138,7 @@ Partial Module modDDECmdProceed
 
                     Catch ex As Exception
                         writeError("Stock split time - " & ex.Message, False)
+                        tmpStr = rowStr(10)
                     End Try
 
                     orderTime = tmpStr
@@ -162,18 +164,17 @@ Partial Module modDDECmdProceed
                         GoTo continueLoop
                     End If
 
-                    ' Exit Sub ends the whole recovery, not just this row. No FINISHED callback or
-                    ' response is sent, and updateSTKBlocked stays True. A non-numeric orderNo
+                    ' A row with a zero or negative orderNo is skipped. A non-numeric orderNo
                     ' throws into the outer Catch instead.
                     If CDbl(orderNo) <= 0 Then
-                        Exit Sub
+                        GoTo continueLoop
                     End If
 
                     ' For a non-zero user type, an order on an account unknown to SATScAct that
-                    ' this user did not input also ends the whole recovery, as above.
+                    ' this user did not input is also skipped.
                     If SATSuserType <> 0 Then
                         If IsNothing(SATScAct.getAccount(accCode)) AndAlso inputBy <> SATSUserID Then
-                            Exit Sub
+                            GoTo continueLoop
                         End If
                     End If
 
@@ -251,6 +252,9 @@ continueLoop:
 
         Catch ex As Exception
             writeError("SATS-RecoverAllOrders failed : [" & ex.Message & "]", False)
+            DELIMITER = "~:~"
+            fMain.updateSTKBlocked = False
+            Response(hWnd, item, cmdID & DELIMITER & "COMMAND_FAIL" & DELIMITER & ex.Message & DELIMITER & value)
         End Try
 
     End Sub
@@ -268,7 +272,7 @@ continueLoop:
         Dim retStr, tmpStr, rowStr() As String
         Dim cnt, j As Integer
         Dim orderDate, orderTime, accCode, buySell, qty, aeCode, inputNum, inputMsgRef, inputBy, bidBroker, askBroker As String
-        Dim outstandingQty, withdrawnBy, withdrawnTime, brokerID As String
+        Dim outstandingQty, withdrawnBy, withdrawnTime, orderBrokerID As String
         Dim i As Integer
         Dim orderNo, orderRef, orderSeq, orderStatus, donePrice, doneQty, message, reduceQty, rejectQty, orderPrice As String
         Dim tmpString, strFull As System.Text.StringBuilder
@@ -361,6 +365,8 @@ continueLoop:
                         If (tmpStr2 = "PM" OrElse tmpStr2 = "下午") AndAlso hour <> 12 Then
                             hour = hour + 12
                             tmpStr = hour & tmpStr.Substring(tmpStr.IndexOf(":"))
+                        ElseIf (tmpStr2 = "AM" OrElse tmpStr2 = "上午") AndAlso hour = 12 Then
+                            tmpStr = "00" & tmpStr.Substring(tmpStr.IndexOf(":"))
                         Else
                             If hour < 10 Then
                                 tmpStr = "0" & tmpStr
@@ -372,6 +378,7 @@ continueLoop:
 
                     Catch ex As Exception
                         writeError("Stock split time - " & ex.Message, False)
+                        tmpStr = rowStr(10)
                     End Try
 
                     orderTime = tmpStr
@@ -388,24 +395,27 @@ continueLoop:
                     outstandingQty = rowStr(20)
                     withdrawnBy = rowStr(21)
                     inputNum = rowStr(22)
-                    ' Here brokerID is a local holding the row's own broker ID. Because of that,
-                    ' rows are not filtered by broker as in the plain recovery.
-                    brokerID = rowStr(23)
+                    orderBrokerID = rowStr(23)
                     inputMsgRef = rowStr(24)
 
                     ' settlementCurrency is the last field, at index 30. Fields 25 to 29 are not
                     ' read.
                     settlementCurrency = rowStr(30)
 
-                    ' Exit Sub stops the whole recovery without FINISHED or a response, and
-                    ' updateSTKBlocked stays True.
+                    ' Orders of neither this broker nor its China Connect broker are skipped, as on
+                    ' the live feed.
+                    If orderBrokerID <> ccBrokerID AndAlso orderBrokerID <> brokerID Then
+                        GoTo continueLoop
+                    End If
+
+                    ' A row with a zero or negative orderNo is skipped.
                     If CDbl(orderNo) <= 0 Then
-                        Exit Sub
+                        GoTo continueLoop
                     End If
 
                     If SATSuserType <> 0 Then
                         If IsNothing(SATScAct.getAccount(accCode)) AndAlso inputBy <> SATSUserID Then
-                            Exit Sub
+                            GoTo continueLoop
                         End If
                     End If
 
@@ -432,7 +442,7 @@ continueLoop:
                     tmpString.Append("OutstandingQty=" & outstandingQty & DELIMITER)
                     tmpString.Append("WithdrawnBy=" & withdrawnBy & DELIMITER)
                     tmpString.Append("InputNum=" & inputNum & DELIMITER)
-                    tmpString.Append("BrokerID=" & brokerID & DELIMITER)
+                    tmpString.Append("BrokerID=" & orderBrokerID & DELIMITER)
                     tmpString.Append("InputMsgRef=" & inputMsgRef & DELIMITER)
                     ' SettleCur is appended last, so it is the first field lost when the
                     ' 254-character cut applies.
@@ -466,6 +476,7 @@ continueLoop:
                     strFull.Append("SettleCur=" & settlementCurrency)
                     modFiles.writeFullRecoverLog(strFull.ToString, False, "RecoverCCOrderMsg.txt")
                     DELIMITER = "~:~"
+continueLoop:
                 Next
                 ' With 31 fields per order, i - 9 is field 22 (InputNum) of the last order. For
                 ' example, 2 orders give i = 62 and rowArray(53).
@@ -478,6 +489,9 @@ continueLoop:
 
         Catch ex As Exception
             writeError("SATS-RecoverAllCCOGOrders failed : [" & ex.Message & "]", False)
+            DELIMITER = "~:~"
+            fMain.updateSTKBlocked = False
+            Response(hWnd, item, cmdID & DELIMITER & "COMMAND_FAIL" & DELIMITER & ex.Message & DELIMITER & value)
         End Try
     End Sub
 #End Region
