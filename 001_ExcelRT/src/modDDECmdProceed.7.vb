@@ -140,9 +140,9 @@ Partial Module modDDECmdProceed
                     Else
                         etime = records((step_ * Recordx) + 8)
                     End If
-                    ' A value starting with the literal 1/1/1900 means no time was set, so it is
+                    ' A value starting with 1/1/1900 or 01/1/1900 means no time was set, so it is
                     ' sent as empty.
-                    If etime.Length > 8 AndAlso etime.Substring(0, 8) = "1/1/1900" Then
+                    If etime.Length > 8 AndAlso (etime.Substring(0, 8) = "1/1/1900" OrElse etime.StartsWith("01/1/1900", StringComparison.Ordinal)) Then
                         etime = String.Empty
                     End If
                     ' The executed time sent on is fields 9 and 13 joined with no separator.
@@ -175,7 +175,7 @@ Partial Module modDDECmdProceed
                                 orderStatus = "PENDING_APPROVE"
                             Case "OPOG"
                                 orderStatus = "PENDING"
-                            Case "OSOG", "PDOG"
+                            Case "OSOG"
                                 orderStatus = "OUTSTANDING"
                             Case "RJOG"
                                 orderStatus = "REJECTED"
@@ -314,6 +314,7 @@ Partial Module modDDECmdProceed
 
             ls = clsOptOrders.UpdateTrade(m_OptOrder, True)
             For Each m_order In ls
+                m_B_qty = 0 : m_S_qty = 0
 
                 ouword = ""
                 Select Case m_order.status2
