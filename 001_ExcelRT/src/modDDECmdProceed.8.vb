@@ -40,6 +40,7 @@ Partial Module modDDECmdProceed
 
         'Loop through 3 account to query all futures order 
         fMain.updateFFBlocked = True
+        Try
         For accountCount = 1 To clsFutAccountInformation.accountsCollection.Count
             accountInfo = clsFutAccountInformation.accountsCollection.Item(accountCount)
             If accountInfo.status = "A" Then
@@ -149,6 +150,7 @@ Partial Module modDDECmdProceed
                                                              accno, inputBy, withdrawnBy, refcode, True)
 
                         For Each ord In ordList
+                            buyQty = 0 : sellQty = 0
                             statusStr = ""
                             Select Case ord.status
                                 Case "PE" ' Pending Approve
@@ -279,8 +281,10 @@ Partial Module modDDECmdProceed
         'set order update done
         cDCr2dde.StatusCallBack(FFADV, "Trade", "FFUTURES_ORDER_CB", "FINISHED")
 
-
-        fMain.updateFFBlocked = False
+        Finally
+            DELIMITER = "~:~"
+            fMain.updateFFBlocked = False
+        End Try
         Response(hWnd, item, cmdID & DELIMITER & "COMMAND_SUCCESS")
 
     End Sub
@@ -334,7 +338,7 @@ Partial Module modDDECmdProceed
                     keyword = keyword & SBmsg.ToString
                     SBmsg.Length = 0
                 End While
-                If counter < 199 Then
+                If counter <= 199 Then
                     For index As Integer = counter To 199
                         cDCr2dde.StatusCallBack("Report", "StkPos", "Code" & index, "0")
                         cDCr2dde.StatusCallBack("Report", "StkPos", "Qty" & index, "0")
