@@ -20,13 +20,14 @@ Partial Module modDDECmdProceed
             If busy Then
                 Try
                     muxProcessBuffer.WaitOne()
-                    cmdBuffer.Add(hWnd, item, value)
+                    busy = Volatile.Read(blockUpdate)
+                    If busy Then cmdBuffer.Add(hWnd, item, value)
                 Catch ex As Exception
                     writeError("modDDECmdProceed - addBuffer - " & ex.Message, False)
                 Finally
                     muxProcessBuffer.ReleaseMutex()
                 End Try
-                Exit Sub
+                If busy Then Exit Sub
             End If
             proceedCmd(hWnd, item, value)
         Catch ex As Exception
@@ -130,12 +131,12 @@ Partial Module modDDECmdProceed
                 Catch ex As Exception
                     writeError("ResumeBuffer: failed : [" & ex.Message & "]", False)
                 Finally
+                    If Not hasCommand Then Volatile.Write(blockUpdate, False)
                     muxProcessBuffer.ReleaseMutex()
                 End Try
             End Try
 
         Loop While hasCommand
-        Thread.VolatileWrite(blockUpdate, False)
     End Sub
 
 
