@@ -173,10 +173,10 @@ Module modDerivatives
                 d1 = (Log(iNominal / iStrike) + (b + (iVolatility * iVolatility) / 2) * timeToMaturity) / vol
 
                 If type.Equals("C") Then
-                    Return CND(d1)
+                    Return Exp((b - cost) * timeToMaturity) * CND(d1)
                 Else
                     ' Put delta lies between -1 and 0.
-                    Return -CND(-d1)
+                    Return -Exp((b - cost) * timeToMaturity) * CND(-d1)
                 End If
             Else
                 Return 0
