@@ -199,10 +199,10 @@ Module modFiles
         For i = 0 To cyrirelBrokers.Length - 1
             strWriter &= DELIMITER & cyrirelBrokers(i)
         Next
-        If strWriter.Length > DELIMITER.Length Then
+        If strWriter.Length >= DELIMITER.Length Then
             strWriter = strWriter.Substring(DELIMITER.Length)
-            writer.WriteLine(strWriter)
         End If
+        writer.WriteLine(strWriter)
         writer.WriteLine("DDE_App_Name=" & DDE_App_Name)
         writer.WriteLine("langCode=" & langCode)
         writer.WriteLine("spreadSheet=" & spreadSheet)
