@@ -44,17 +44,19 @@ Module modUpdate
     End Function
 
     Public Function downloadFiles() As Boolean
+        Dim bw As BinaryWriter = Nothing
+        Dim br As BinaryReader = Nothing
+        Dim response As HttpWebResponse = Nothing
         Try
             Dim byteBuffer(1025) As Byte
             Dim fileSize As Integer
-            Dim bw As BinaryWriter
 
             Dim totalToRead As Integer
 
             downloadFiles = True
             For i = 0 To filesDownloadPath.Length - 1
                 Dim request As HttpWebRequest = CType(WebRequest.Create(filesDownloadPath(i)), HttpWebRequest)
-                Dim response As HttpWebResponse = CType(request.GetResponse(), HttpWebResponse)
+                response = CType(request.GetResponse(), HttpWebResponse)
                 fileSize = CType(response.ContentLength, Integer)
 
                 filesSize(i) = fileSize
@@ -65,7 +67,7 @@ Module modUpdate
 
                 totalToRead = 1024
                 bw = New BinaryWriter(New FileStream(filesName(i) + ".update", FileMode.Create, FileAccess.Write, FileShare.None))
-                Dim br As BinaryReader = New BinaryReader(response.GetResponseStream())
+                br = New BinaryReader(response.GetResponseStream())
                 Dim bytesRead As Integer = br.Read(byteBuffer, 0, totalToRead)
                 While bytesRead > 0
                     bw.Write(byteBuffer, 0, bytesRead)
@@ -106,7 +108,11 @@ Module modUpdate
             End If
         Catch ex As Exception
             writeError(ex.ToString, False)
+            downloadFiles = False
         Finally
+            If bw IsNot Nothing Then bw.Close()
+            If br IsNot Nothing Then br.Close()
+            If response IsNot Nothing Then response.Close()
         End Try
     End Function
     Public Sub runFiles()
@@ -120,11 +126,14 @@ Module modUpdate
 
                     ' Create the new process
                     Dim proc As Process = Process.Start(procInfo)
+                    proc.BeginOutputReadLine()
                     proc.WaitForExit(100000)
+                    proc.Dispose()
                 End If
             Next
         Catch ex As Exception
-            ' eat exception
+            ' log exception
+            writeError(ex.ToString, False)
         End Try
     End Sub
     ' *****************************************************************************
