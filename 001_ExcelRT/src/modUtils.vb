@@ -324,7 +324,7 @@ L0:
         Try
             Dim threeDigit As Integer = Integer.Parse(inputYearLastDigit)
             Dim yearValue As Long = Year(Now) - Year(Now) Mod 10 + threeDigit
-            If Math.Abs(Year(Now) - yearValue) < 5 Then
+            If Year(Now) - yearValue < 5 Then
                 Return yearValue
             Else
                 Return yearValue + 10
