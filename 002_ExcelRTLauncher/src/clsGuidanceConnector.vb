@@ -30,10 +30,12 @@ Public Class clsGuidanceConnector
             myStr.ReadLine()
             ' Only the first connector to read a line records its address, and later ones leave it
             ' unchanged.
-            If Not addressIsSet Then
-                addressIsSet = True
-                successGuidanceAddress = address
-            End If
+            SyncLock GetType(clsGuidanceConnector)
+                If Not addressIsSet Then
+                    addressIsSet = True
+                    successGuidanceAddress = address
+                End If
+            End SyncLock
 
             wh.Set()
             myStr.Close()
