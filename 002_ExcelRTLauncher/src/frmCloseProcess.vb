@@ -103,7 +103,7 @@ Public Class frmCloseProcess
             End While
             Threading.Thread.Sleep(500)
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "Close Process", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 End Class
