@@ -19,11 +19,14 @@ Partial Public Class frmLauncher
     Protected programUpdated As Boolean = True
 
     Private Sub increasingOpacity()
-        Me.Opacity = 0
+        Me.Invoke(New updateStatusBarDelegate(AddressOf setOpacity), New Object() {0.0})
         For i As Integer = 0 To 9
-            Me.Opacity = Me.Opacity + 0.1
+            Me.Invoke(New updateStatusBarDelegate(AddressOf setOpacity), New Object() {(i + 1) / 10})
             Thread.Sleep(100)
         Next i
+    End Sub
+    Private Sub setOpacity(ByVal value As Double)
+        Me.Opacity = value
     End Sub
     Private Sub frmLauncher_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         Dim opacityDelegate As New _increasingOpacity(AddressOf increasingOpacity)
@@ -60,7 +63,7 @@ Partial Public Class frmLauncher
                         n += 1
                     End While
                 Next i
-                If n > 20 Then
+                If n >= 20 Then
                     Exit While
                 End If
                 procList = getProcessList(processName)
@@ -130,7 +133,7 @@ Partial Public Class frmLauncher
             Dim arguments As String = ""
             If refArgs.Length > 1 Then
                 For i As Integer = 1 To refArgs.Length - 1
-                    arguments &= refArgs(i) & " "
+                    arguments &= If(refArgs(i).Contains(" "), """" & refArgs(i) & """", refArgs(i)) & " "
                 Next i
                 arguments = arguments.Substring(0, arguments.Length - 1)
             End If
@@ -142,7 +145,7 @@ Partial Public Class frmLauncher
             Threading.Thread.Sleep(200)
             Dim longH As IntPtr = p.MainWindowHandle
             Call SetForegroundWindow(longH.ToInt32)
-            Me.Close()
+            Me.Invoke(New MethodInvoker(AddressOf Me.Close))
         End Try
     End Sub
     Private Sub updateCurrentProgress(ByVal currentProgress As String)
@@ -194,9 +197,10 @@ Partial Public Class frmLauncher
             clsGuidanceConnector.successGuidanceAddress = guidanceAddressArray(0)
         End Try
         Dim count As Integer = 0
+        Dim aRequest As New WebClient
+        Dim aStream As Stream = Nothing
         Try
-            Dim aRequest As New WebClient
-            Dim aStream As Stream = aRequest.OpenRead(clsGuidanceConnector.successGuidanceAddress)
+            aStream = aRequest.OpenRead(clsGuidanceConnector.successGuidanceAddress)
             Dim sr As New StreamReader(aStream)
             Dim sMessage As String = sr.ReadLine
             sMessage = sMessage.Replace("~:~", Chr(4))
@@ -215,13 +219,18 @@ Partial Public Class frmLauncher
             SOAPAddress.Item("DDES") = "https://dde.example/DDEws/DDERM.asmx"
         Catch ex As Exception
             SOAPAddress.Item("DDES") = "https://dde.example/DDEws/DDERM.asmx"
+        Finally
+            If aStream IsNot Nothing Then aStream.Close()
+            aRequest.Dispose()
         End Try
 
 
     End Sub
     Public Function iniWebService() As Boolean
         Try
-            Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Console", True).SetValue("LoadConIme", 0)
+            Using consoleKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Console", True)
+                consoleKey.SetValue("LoadConIme", 0)
+            End Using
             DDESws = New DDESWebServ.DDERM
             ServicePointManager.SecurityProtocol = &HC0
             aCookie = New CookieContainer
@@ -239,7 +248,9 @@ Partial Public Class frmLauncher
         Catch ex As Exception
             Return False
         Finally
-            Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Console", True).SetValue("LoadConIme", 1)
+            Using consoleKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Console", True)
+                consoleKey.SetValue("LoadConIme", 1)
+            End Using
         End Try
     End Function
     Public Function downloadFiles() As Boolean
@@ -260,33 +271,37 @@ Partial Public Class frmLauncher
                 End If
                 Dim num_bytes As Integer = 1024
                 x = 0
-                Dim bw As BinaryWriter
-                If filesDirectory(n) = "" Then
-                    bw = New BinaryWriter(New FileStream(filesName(n) & ".update", FileMode.Create, FileAccess.Write, FileShare.None))
-                Else
-                    bw = New BinaryWriter(New FileStream("[" & filesDirectory(n) & "]" & filesName(n) & ".update", FileMode.Create, FileAccess.Write, FileShare.None))
-                End If
-                Dim reader As New BinaryReader(k.GetResponseStream)
-                Me.Invoke(New updateStatusBarDelegate(AddressOf updateStatusBar), New Object() {0})
-                Me.Invoke(New updateCurrentProgressDelegate(AddressOf updateCurrentProgress), New Object() {"Downloading " & filesName(n)})
-                Dim y As Integer = reader.Read(w, 0, num_bytes)
-                x += y
-                While y > 0
-                    bw.Write(w, 0, y)
-                    bw.Flush()
-                    y = reader.Read(w, 0, num_bytes)
-                    x += y
-                    If x > next_count * count Then
-                        Me.BeginInvoke(New updateStatusBarDelegate(AddressOf updateStatusBar), New Object() {CDbl(x / s * 1)})
-                        next_count += 1
+                Dim bw As BinaryWriter = Nothing
+                Dim reader As BinaryReader = Nothing
+                Try
+                    If filesDirectory(n) = "" Then
+                        bw = New BinaryWriter(New FileStream(filesName(n) & ".update", FileMode.Create, FileAccess.Write, FileShare.None))
+                    Else
+                        bw = New BinaryWriter(New FileStream("[" & filesDirectory(n) & "]" & filesName(n) & ".update", FileMode.Create, FileAccess.Write, FileShare.None))
                     End If
-                End While
-                bw.Flush()
-                bw.Close()
+                    reader = New BinaryReader(k.GetResponseStream)
+                    Me.Invoke(New updateStatusBarDelegate(AddressOf updateStatusBar), New Object() {0})
+                    Me.Invoke(New updateCurrentProgressDelegate(AddressOf updateCurrentProgress), New Object() {"Downloading " & filesName(n)})
+                    Dim y As Integer = reader.Read(w, 0, num_bytes)
+                    x += y
+                    While y > 0
+                        bw.Write(w, 0, y)
+                        bw.Flush()
+                        y = reader.Read(w, 0, num_bytes)
+                        x += y
+                        If x > next_count * count Then
+                            Me.BeginInvoke(New updateStatusBarDelegate(AddressOf updateStatusBar), New Object() {CDbl(x / s * 1)})
+                            next_count += 1
+                        End If
+                    End While
+                    bw.Flush()
+                Finally
+                    If bw IsNot Nothing Then bw.Close()
+                    If reader IsNot Nothing Then reader.Close()
+                    k.Close()
+                End Try
                 bw = Nothing
-                reader.Close()
                 reader = Nothing
-                k.Close()
                 k = Nothing
                 If filesDirectory(n) = "" Then
                     Dim updateFile As New FileInfo(filesName(n) & ".update")
@@ -313,8 +328,8 @@ Partial Public Class frmLauncher
 
                     Else
                         If File.Exists("[" & filesDirectory(i) & "]" & filesName(i) & ".update") Then
-                            If Directory.Exists(Application.StartupPath & "\" & filesDirectory(i)) = False Then
-                                Directory.CreateDirectory(Application.StartupPath & "\" & filesDirectory(i))
+                            If Directory.Exists(filesDirectory(i)) = False Then
+                                Directory.CreateDirectory(filesDirectory(i))
                             End If
                             If File.Exists(filesDirectory(i) & "\" & filesName(i)) Then
                                 File.Delete(filesDirectory(i) & "\" & filesName(i))
@@ -338,6 +353,17 @@ Partial Public Class frmLauncher
                 Next i
             End If
         Catch ex As Exception
+            downloadFiles = False
+            For i As Integer = 0 To filesName.Length - 1
+                Try
+                    If filesDirectory(i) = "" Then
+                        File.Delete(filesName(i) & ".update")
+                    Else
+                        File.Delete("[" & filesDirectory(i) & "]" & filesName(i) & ".update")
+                    End If
+                Catch
+                End Try
+            Next i
         Finally
         End Try
     End Function
