@@ -7,13 +7,15 @@ Module modProcess
     Private Sub createRegistryKey()
         Dim regKey As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Example Brokerage")
         If IsNothing(regKey) Then
-            Registry.LocalMachine.CreateSubKey("Software\Example Brokerage")
+            regKey = Registry.LocalMachine.CreateSubKey("Software\Example Brokerage")
         End If
+        If Not IsNothing(regKey) Then regKey.Close()
 
         regKey = Registry.LocalMachine.OpenSubKey("Software\Example Brokerage\Excel RealTime")
         If IsNothing(regKey) Then
-            Registry.LocalMachine.CreateSubKey("Software\Example Brokerage\Excel RealTime")
+            regKey = Registry.LocalMachine.CreateSubKey("Software\Example Brokerage\Excel RealTime")
         End If
+        If Not IsNothing(regKey) Then regKey.Close()
     End Sub
 
     Public Sub writeProcessIDToRegistry(ByVal key As String, ByVal id As Integer)
@@ -21,14 +23,23 @@ Module modProcess
         createRegistryKey()
         Dim regKey As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Example Brokerage\Excel RealTime", True)
 
-        regKey.SetValue(key, id)
+        Try
+            regKey.SetValue(key, id)
+        Finally
+            regKey.Close()
+        End Try
 
     End Sub
 
     Public Function getProcessIDFromRegistry(ByVal key As String) As Integer
         Dim regKey As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Example Brokerage\Excel RealTime", False)
 
-        getProcessIDFromRegistry = CInt(regKey.GetValue(key))
+        If IsNothing(regKey) Then Return 0
+        Try
+            getProcessIDFromRegistry = CInt(regKey.GetValue(key))
+        Finally
+            regKey.Close()
+        End Try
 
     End Function
 
