@@ -117,7 +117,9 @@ Module modUpdate
                     info.UseShellExecute = False
 
                     p = Process.Start(info)
+                    p.BeginOutputReadLine()
                     p.WaitForExit(100000)
+                    p.Dispose()
                 End If
             Next
         Catch ex As Exception
