@@ -478,6 +478,7 @@ Public Class ctlStock
             rtnar(3) = value
             Me.BeginInvoke(New _updateStock(AddressOf updateStock), rtnar)
         Catch ex As Exception
+            writeError("ctlStock - updateCallback: " & ex.Message, False)
         End Try
     End Sub
 
@@ -588,7 +589,7 @@ Public Class ctlStock
         Try
             Dim i As Integer = lstStkColl.SelectedIndex
             removeItem(CStr(lstStkColl.SelectedItem))
-            lstStkColl.SelectedIndex = i
+            lstStkColl.SelectedIndex = Math.Min(i, lstStkColl.Items.Count - 1)
         Catch ex As Exception
             writeError("ctlStock - lstStkColl_KeyDown: " & ex.Message, False)
         End Try
@@ -598,7 +599,7 @@ Public Class ctlStock
         Try
             Dim i As Integer = lstStkColl.SelectedIndex
             removeItem(CStr(lstStkColl.SelectedItem))
-            lstStkColl.SelectedIndex = i
+            lstStkColl.SelectedIndex = Math.Min(i, lstStkColl.Items.Count - 1)
             ExtendSession()
         Catch ex As Exception
         End Try
