@@ -136,7 +136,7 @@ Public Class clsFutOrders
                     If (tOrder.status = PDOG) Then tOrder.status = OSOG
                     If penList.ContainsKey(key) Then
                         parent = penList(key)
-                        parent.status = statusKey
+                        parent.status = tOrder.status
                         If Not outList.ContainsKey(key) Then
                             outList.Add(key, parent)
                             batchList.Add(parent)
