@@ -348,6 +348,8 @@ Partial Public Class frmMain
                         Hour += 12
                         orderTime = CInt(Hour) & orderTime.Substring(orderTime.IndexOf(":"))
                     End If
+                ElseIf (milli = "AM" OrElse milli = "上午") AndAlso Hour = 12 Then
+                    orderTime = "00" & orderTime.Substring(orderTime.IndexOf(":"))
                 Else
                     If Hour < 10 Then
                         orderTime = "0" & orderTime
@@ -358,6 +360,7 @@ Partial Public Class frmMain
                 If orderTime = "" Then orderTime = updates(10)
             Catch ex As Exception
                 writeError("Stock split time - " & ex.Message, False)
+                orderTime = updates(10)
             End Try
             OrdTime = orderTime
 
