@@ -70,7 +70,7 @@ Module modDDECmdProceed
                 ' Each currency record takes 8 fields, with the currency code at offset 0. For
                 ' example, two records give 16 fields and UBound 15, so (15 - 7) / 8 = 1 and iii
                 ' runs from 0 to 1.
-                For iii = 0 To (i - 7) / 8
+                For iii = 0 To Int((i - 7) / 8)
                     ' Balance is Cheque plus FundTrf plus field 3 of the record; field 3 is only
                     ' sent inside this sum. For example, 100 + 20 + 5 gives Balance 125.
                     bal = CDbl(tempstr(8 * iii + 1)) + CDbl(tempstr(8 * iii + 2)) + CDbl(tempstr(8 * iii + 3))
