@@ -6,27 +6,35 @@ Module modProcess
         Dim subKey As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Example Brokerage")
         If IsNothing(subKey) Then
             ' key not found - create key 
-            Registry.LocalMachine.CreateSubKey("Software\Example Brokerage")
+            subKey = Registry.LocalMachine.CreateSubKey("Software\Example Brokerage")
         End If
+        If Not IsNothing(subKey) Then subKey.Close()
 
         subKey = Registry.LocalMachine.OpenSubKey("Software\Example Brokerage\Excel RealTime")
         If IsNothing(subKey) Then
             ' key not found - create key 
-            Registry.LocalMachine.CreateSubKey("Software\Example Brokerage\Excel RealTime")
+            subKey = Registry.LocalMachine.CreateSubKey("Software\Example Brokerage\Excel RealTime")
         End If
+        If Not IsNothing(subKey) Then subKey.Close()
     End Sub
 
     Public Sub writeProcessIDToRegistry(ByVal key As String, ByVal id As Int32)
         ' Ensures the key exists so the writable open below finds it.
         createRegistryKey()
         Dim subKey As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Example Brokerage\Excel RealTime", True)
-        subKey.SetValue(key, id)
+        Try
+            subKey.SetValue(key, id)
+        Finally
+            subKey.Close()
+        End Try
     End Sub
     Public Function getProcessIDFromRegistry(ByVal key As String) As Int32
         Dim iID As Int32
         Dim subKey As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Example Brokerage\Excel RealTime", False)
+        If IsNothing(subKey) Then Return 0
         ' A missing value name yields Nothing, which converts to 0.
         iID = subKey.GetValue(key)
+        subKey.Close()
         Return iID
     End Function
 
