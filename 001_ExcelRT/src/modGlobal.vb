@@ -358,7 +358,9 @@ Module modGlobal
     Public Function iniWebService() As Boolean
         Try
 
-            Registry.CurrentUser.OpenSubKey("Console", True).SetValue("LoadConIme", 0)
+            Using consoleKey As RegistryKey = Registry.CurrentUser.OpenSubKey("Console", True)
+                consoleKey.SetValue("LoadConIme", 0)
+            End Using
 
             ' using to validate Webserver Certificate 
             ServicePointManager.CertificatePolicy = New MyPolicy
@@ -408,7 +410,9 @@ Module modGlobal
             End If
             writeError(CStr(iniWebService) + ex.ToString, False)
         Finally
-            Registry.CurrentUser.OpenSubKey("Console", True).SetValue("LoadConIme", 1)
+            Using consoleKey As RegistryKey = Registry.CurrentUser.OpenSubKey("Console", True)
+                consoleKey.SetValue("LoadConIme", 1)
+            End Using
         End Try
     End Function
 
@@ -458,9 +462,10 @@ Module modGlobal
 
 
         Dim timeout As Integer = 0
+        Dim wc As New Net.WebClient
+        Dim aStream As IO.Stream = Nothing
         Try
-            Dim wc As New Net.WebClient
-            Dim aStream As IO.Stream = wc.OpenRead(clsGuidanceConnector.successGuidanceAddress)
+            aStream = wc.OpenRead(clsGuidanceConnector.successGuidanceAddress)
             Dim aStreamReader As New IO.StreamReader(aStream)
             Dim tempString As String = aStreamReader.ReadLine
 
@@ -487,6 +492,9 @@ Module modGlobal
         Catch ex As Exception
             SOAPAddress.Item("DDES") = DDEStestingWS
             writeError("initGuidanceParameter() " + ex.ToString, False)
+        Finally
+            If aStream IsNot Nothing Then aStream.Close()
+            wc.Dispose()
         End Try
 
 
