@@ -161,6 +161,8 @@ Public Class DdeCommandTests
         LoggedIn()
         Dim no As String = Trade("C10001", "00005", "B", 400, "50")
         Assert.Equal("COMMAND_SUCCESS~:~ORDER_MODIFIED~:~OrderNo=" & no & "~:~Qty=800~:~Price=51", Run("MODIFYSTOCK~:~OrderNo=" & no & "~:~Qty=800~:~Price=51"))
+        ' A fractional quantity is sent rounded, and the reply gives what was sent.
+        Assert.Equal("COMMAND_SUCCESS~:~ORDER_MODIFIED~:~OrderNo=" & no & "~:~Qty=800~:~Price=51", Run("MODIFYSTOCK~:~OrderNo=" & no & "~:~Qty=800.4~:~Price=51"))
         Assert.StartsWith("COMMAND_FAIL~:~MODIFY_FAIL~:~", Run("MODIFYSTOCK~:~OrderNo=999999~:~Qty=800~:~Price=51"))
     End Sub
 

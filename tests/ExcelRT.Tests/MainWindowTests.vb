@@ -55,6 +55,12 @@ Public Class MainWindowTests
             Assert.Equal({name0, CStr(min0 * 10), CStr(Not ssl0), CStr(life0), "False"},
                          OnUI(Function() {fSetting.txtDDEAppName.Text, CStr(fSetting.tskfMinTransparent.Value), CStr(fSetting.cbxPMPSSL.Checked),
                                           CStr(fSetting.nudSessionTOut.Value), CStr(fSetting.btnSave.Enabled)}))
+            ' Cancel drops the edits: the form opens again on the stored values.
+            OnUI(Sub() fSetting.txtDDEAppName.Text = name0 & "Y")
+            Click(fSetting, "btnCancel")
+            Click(fMain, "btnSetting")
+            Assert.True(WaitFor(Function() fSetting.Visible))
+            Assert.Equal({name0, "False"}, OnUI(Function() {fSetting.txtDDEAppName.Text, CStr(fSetting.btnSave.Enabled)}))
 
             OnUI(Sub()
                      fSetting.txtDDEAppName.Text = name0 & "X"

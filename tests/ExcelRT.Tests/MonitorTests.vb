@@ -137,7 +137,10 @@ Public Class MonitorTests
         Dim key As String = If(tabName = Foreign, ForeignFuturesDefaultContract.RawToCyrirelForm(code), code)
         Dim fid As String = If(tabName = Stock, "P5", If(tabName = Foreign, "F009", "P11"))
         Assert.True(Takes(tabName, feeder, key, fid))
-        Remove(tabName, code)
+        sessionExpTime = Now.AddMinutes(1)
+        Remove(tabName, code) ' the last code listed
+        Assert.True(sessionExpTime > Now.AddMinutes(2), "removing the last code did not extend the session")
+        Assert.Equal(OnUI(Function() Listed(tabName).Items.Count - 1), OnUI(Function() Listed(tabName).SelectedIndex))
         Assert.False(OnUI(Function() Listed(tabName).Items.Contains(code) OrElse DefineList(tabName).Contains(code)))
         Assert.Null(DdeValue(code, priceItem)) ' the topic is gone
         Assert.False(Takes(tabName, feeder, key, fid))
@@ -439,6 +442,20 @@ Public Class MonitorTests
             CurrOpenFile = ""
             If fileOpen Then IO.File.Delete(file)
             Remove(Stock, "00941")
+        End Try
+    End Sub
+
+    ' A save that fails says so, and not that it saved.
+    <Fact>
+    Public Sub Save_ThatFails_SaysSo_AndNotThatItSaved()
+        MainWindow()
+        CurrOpenFile = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString(), "list.dat") ' a folder that is not there
+        Try
+            Dim asked As Integer = MessageCount()
+            OnUI(Sub() fMain.mnuSaveList.PerformClick())
+            Assert.Equal("Save file Error.", MessagesSince(asked))
+        Finally
+            CurrOpenFile = ""
         End Try
     End Sub
 
