@@ -8,7 +8,7 @@ Public Module WebServer
     Public Const NS As String = "http://tempuri.org/DDEws/DDERM"
     Private Const SoapNS As String = "http://schemas.xmlsoap.org/soap/envelope/"
 
-    ' The operations the proxy (DDERM.7.vb) declares with SoapParameterStyle.Bare.
+    ' The operations the proxy (DDERM.StockOptions.vb) declares with SoapParameterStyle.Bare.
     Private ReadOnly bareOps As New HashSet(Of String)({"OATS_getStockAsset2", "OATS_getMargin", "OATS_CheckHedgedAccount",
         "OATS_getHedgedMargin", "OATS_getHedgedMarginOS", "OATS_getMarginTotal", "OATS_getPremium", "OATS_ReduceOrder",
         "OATS_RecoverAllOrders", "OATS_RequestList", "OATS_QuoteRequest", "OATS_GetAvgPrice3", "OATS_GetAvgPriceFinal",
