@@ -1,5 +1,5 @@
 ' Stand-in for the PMPClientAPILib client (the PMP price-feed client library, COM on Windows), written
-' for this project from the calls in 001_ExcelRT/src/PMPmgr.vb; it is not the maker's code and the wire
+' for this project from the calls in ExcelRT/src/PMPmgr.vb; it is not the maker's code and the wire
 ' protocol below is this stand-in's own, spoken by the feed side of stubs/BrokerServer (FeedServer.vb).
 '
 ' Protocol: one line a message, ending in LF. Fields are split by "|". Every field is escaped: a byte

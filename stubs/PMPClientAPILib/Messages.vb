@@ -1,5 +1,5 @@
 ' Stand-in for the PMPClientAPILib message types (ClientMessage, TopicData, FieldList), written for this
-' project from the calls in 001_ExcelRT/src/PMPmgr.vb; not the maker's code. They read the MSG lines of
+' project from the calls in ExcelRT/src/PMPmgr.vb; not the maker's code. They read the MSG lines of
 ' this stand-in's own protocol (see Client.vb).
 
 Public Class ClientMessage
