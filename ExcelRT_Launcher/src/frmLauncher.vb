@@ -19,9 +19,9 @@ Partial Public Class frmLauncher
     Protected programUpdated As Boolean = True
 
     Private Sub increasingOpacity()
-        Me.Invoke(New updateStatusBarDelegate(AddressOf setOpacity), New Object() {0.0})
+        Me.Invoke(New setOpacityDelegate(AddressOf setOpacity), New Object() {0.0})
         For i As Integer = 0 To 9
-            Me.Invoke(New updateStatusBarDelegate(AddressOf setOpacity), New Object() {(i + 1) / 10})
+            Me.Invoke(New setOpacityDelegate(AddressOf setOpacity), New Object() {(i + 1) / 10})
             Thread.Sleep(100)
         Next i
     End Sub
@@ -370,6 +370,7 @@ Partial Public Class frmLauncher
     Private Delegate Sub _increasingOpacity()
     Private Delegate Sub updateCurrentProgressDelegate(ByVal currentProgress As String)
     Private Delegate Sub updateStatusBarDelegate(ByVal progress As Double)
+    Private Delegate Sub setOpacityDelegate(ByVal value As Double)
     Private Sub frmLauncher_Closed(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Closed
         Try
             Dim thisProcess As Process = Process.GetCurrentProcess
