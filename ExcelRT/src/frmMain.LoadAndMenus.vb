@@ -435,7 +435,8 @@ Partial Public Class frmMain
                         ' Element 0 of the reply is a leading value kept in ls_ExceptKey, followed
                         ' by key/flag pairs, so key i sits at 2*i+1 and its flag at 2*i+2. For
                         ' example, UBound 4 gives an upper bound of 4/2-1 = 1, which reads the
-                        ' pairs at 1,2 and 3,4. The bound uses integer division, so an unpaired last element is skipped.
+                        ' pairs at 1,2 and 3,4. The bound uses integer division, so an unpaired last
+                        ' element is skipped.
                         For li = 0 To li_FFindex \ 2 - 1
                             If lsa_FFkeyData(2 * li + 2) = "T" Then
                                 requestOPTKeys.Add(lsa_FFkeyData(2 * li + 1))

@@ -24,12 +24,9 @@ Partial Public Class frmMain
 
 #End Region
 
-    ' Set by saveList when the last save did not complete.
-    Private saveListFailed As Boolean
-
     ' related function : newList, openList, saveList, mnuSaveAsList_Click ,mnuSaveList_Click
-    Public Sub saveList(ByVal Filename As String)
-        saveListFailed = False
+    ' Returns whether the lists were saved.
+    Public Function saveList(ByVal Filename As String) As Boolean
         ' Writes four lines in a fixed order: stock, stock options, local futures, foreign
         ' futures. Each line is "name=" followed by the items joined by modConst.DELIMITER. Two
         ' items A and B give "defineListStock=A" & DELIMITER & "B". An empty list still writes its
@@ -88,13 +85,13 @@ Partial Public Class frmMain
                 astreamWriter.Flush()
                 astreamWriter.Close()
                 isSaved = True
+                Return True
             End If
         Catch ex As Exception
-            saveListFailed = True
             Msgbox(Nothing, "Save file Error.", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
             writeError("frmMain - saveList: " & ex.Message, False)
         End Try
-    End Sub
+    End Function
 
     ''' <summary>
     ''' Sets the thread culture to SystemCulture during the Excel interop calls, since Excel
@@ -410,13 +407,11 @@ Partial Public Class frmMain
         ' With no file open, the list is saved to CONFIG\DEFINE.DAT under the startup folder. The
         ' message shows only the part after the last backslash, so "C:\lists\a.dat" shows "a.dat".
         If CurrOpenFile <> "" Then ' open form default 'DEFINE.DAT'
-            saveList(CurrOpenFile)
-            If Not saveListFailed Then
+            If saveList(CurrOpenFile) Then
                 Msgbox(Me, "File: " & CurrOpenFile.Split("\"c)(CurrOpenFile.Split("\"c).Length - 1) & " Saved Successful.", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
             End If
         Else
-            saveList(Application.StartupPath & "\CONFIG\DEFINE.DAT")
-            If Not saveListFailed Then
+            If saveList(Application.StartupPath & "\CONFIG\DEFINE.DAT") Then
                 Msgbox(Me, "Default File: DEFINE.DAT Saved Successful.", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
             End If
         End If

@@ -485,7 +485,6 @@ Module modGlobal
             BlockedUser = Split(tempString, DELIMITER)
             aStreamReader.Close()
             aStreamReader = Nothing
-            wc.Dispose()
         Catch ex As WebException
             SOAPAddress.Item("DDES") = DDEStestingWS
             writeError("initGuidanceParameter() Broker address page is not ready " + vbCrLf + ex.ToString, False)

@@ -214,7 +214,6 @@ Partial Public Class frmLauncher
             BlockedUser = Split(sMessage, "~:~")
             sr.Close()
             sr = Nothing
-            aRequest.Dispose()
         Catch ex As WebException
             SOAPAddress.Item("DDES") = "https://dde.example/DDEws/DDERM.asmx"
         Catch ex As Exception
