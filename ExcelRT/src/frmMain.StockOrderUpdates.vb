@@ -71,7 +71,7 @@ Partial Public Class frmMain
                         Next
                     End If
                 Case OPTADV
-                    If Not isFFWDSconnected Then
+                    If Not isOPTPMPconnected Then
                         For Each requestKey As String In requestOPTKeys
                             Call cDCr.release(Me, OPTADV, requestKey, requestingOPTIDs, True)
                             Call cDCr.request(Me, OPTADV, requestKey, requestingOPTIDs)

@@ -92,7 +92,9 @@ Public Class DdeCommandTests
 
     Private Shared Function Requested(ByVal feeder As String, ByVal key As String) As Boolean
         Dim requesters As Hashtable = CType(GetType(clsDataCenter).GetField("requesters", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(cDCr), Hashtable)
-        Return requesters.ContainsKey(feeder) AndAlso CType(requesters(feeder), Hashtable).ContainsKey(key)
+        ' A key stays in the table when it is released; its fields then have no requester left.
+        Return requesters.ContainsKey(feeder) AndAlso CType(requesters(feeder), Hashtable).ContainsKey(key) _
+            AndAlso CType(requesters(feeder)(key), Hashtable).Values.Cast(Of Hashtable).Any(Function(r) r.Count > 0)
     End Function
 
     ' ---- one test per command
@@ -111,6 +113,14 @@ Public Class DdeCommandTests
         For Each item As String In {"SO_Status", "LFO_Status", "FFO_Status", "OPO_Status"}
             Assert.True(WaitFor(Function() DdeValue("System", item) = "connected", 10), "System!" & item & ": " & DdeValue("System", item))
         Next
+        ' The options feed down while the foreign futures feed is up: a login asks the options feed again.
+        cDCr.release(fMain, OPTADV, "O10001", fMain.requestingOPTIDs, True)
+        Assert.False(Requested(OPTADV, "O10001"))
+        isOPTPMPconnected = False
+        isFFWDSconnected = True
+        isDDETradeLogin = False
+        Assert.Equal("COMMAND_SUCCESS", Run("LOGIN~:~ID=USER01~:~CH=SATS"))
+        Assert.True(Requested(OPTADV, "O10001"), OPTADV & "O10001 is not requested again")
     End Sub
 
     <Theory>
