@@ -656,10 +656,14 @@ Module modGlobal
                             Dim plist() As Diagnostics.Process
                             plist = Diagnostics.Process.GetProcesses()
                             For Each tprocessOne In plist
-                                If tprocessOne.MainModule.ModuleName.ToUpper = "EXCELRT_LAUNCHER.EXE" Then
-                                    tprocessOne.WaitForExit()
-                                    Exit For
-                                End If
+                                ' A process whose module can't be read (access denied) is passed over; the search goes on.
+                                Try
+                                    If tprocessOne.MainModule.ModuleName.ToUpper = "EXCELRT_LAUNCHER.EXE" Then
+                                        tprocessOne.WaitForExit()
+                                        Exit For
+                                    End If
+                                Catch ex As Exception
+                                End Try
                             Next
                         Catch ex As Exception
                         Finally
